@@ -1,0 +1,260 @@
+Option Explicit On
+Imports System.Data.OleDb
+Imports Microsoft.Win32
+Imports System.Math
+Module Module1
+
+    Public ExameTypeStr As String
+
+    Public SysPipeFileNamePathStrFull As String  '当前系统文件的完整路径
+    Public SysPipeFileNameStrFull As String    '当前系统文件名的完整路径
+    Public SysPipeFileExtrNameStr As String    '当前系统文件的扩展名
+    Public SysPipeFileNameStr As String      '当前系统文件的文件名
+    Public NewCSFileNameStr As String   '测试数据
+    Public SysUserFileNameStrFull As String   '当前系统文件的完整路径
+    Public CurrentPathStr As String   '当前操作系统第一层的完整路径
+    Public NewFileNameStr As String
+    Public NewPathStr As String
+    Public XLMCStr As String
+    Public XLDMStr As String
+    Public SqlStr As String
+    Public RowNum As Long
+    Public CowNum As Long
+    Public BDH As String
+    Public SDH As String
+    Public PDH As String
+    Public ADH As String
+    Public RecNum As Long
+    Public RecID As Long
+    Public PipePointBM As String
+    Public PipeLineBM As String
+    Public BlockNameStr As String
+    ''' <summary>
+    ''' Upper bound 3 gives four slots, 0 to 3, one per pipe category.
+    ''' </summary>
+    Public PipePSName(3) As String
+    Public PipePSCode(3) As String
+    Public PipePSQSDW(3) As String
+    Public PipePSColor(3) As Integer
+    Public StartPoint(2) As Double
+    Public EndPoint(2) As Double
+    Public PipeBZLXStr(7) As String  '管点标注类型
+    Public Pi As Object = 3.1415926535
+    Public MidPoint(2) As Double
+    Public InsertPoint(2) As Double
+    Public CirclePoint(2) As Double
+    Public TextPoint(2) As Double
+    Public BasicPoint(2) As Double
+    Public Conn As OleDbConnection
+    Public ConnCS As OleDbConnection
+    Public ConnNew As OleDbConnection
+    Public objDa As OleDbDataAdapter
+    Public objDs As DataSet
+    Public objCmd As OleDbCommand
+    Public objCmd1 As OleDbCommand
+    Public objCmd2 As OleDbCommand
+    Public objDt As DataTable
+    Public objRd As OleDbDataReader
+    Public objRdLine As OleDbDataReader
+    Public objRdPoint As OleDbDataReader
+    Public objRd1 As OleDbDataReader
+    Public objRd2 As OleDbDataReader
+    Public MyRow As DataRow
+    Public TextRotate As Double
+    Public BlockRotate As Double
+    Public LineRotate As Double
+    Public LineLen As Double
+    Public LineAngle As Double
+    Public TextHeightNum As Double
+    Public DrawScaleNum As Double
+    Public DTZ As String
+    Public FSW As String
+    Public DtzFsw As String
+    Public MessOutStr As String
+    Public VarAttributes As Object
+    Public OffsetObj As Object
+    Public FieldNameStr As String
+    Public FieldTypeStr As String
+    Public FieldLenNum As Integer
+    Public CoorStartX As Double
+    Public CoorStartY As Double
+    Public CoorEndX As Double
+    Public CoorEndY As Double
+    Public TFHAllStr As String
+    Public ShowPictureStr As String
+    Public WrongFileNameStr As String
+    Public TabNameStr As String
+    Public NKJCMessStr As String
+    Public NKJCXMBHStr As String
+    Public NKJCXMMCStr As String
+    Public NKJCDLMCStr As String
+    Public NKJCSPMCStr As String
+
+    Public AddRecTF As Boolean
+    Public MaxRecNum As Long
+    Public QXBHNum As Long
+    Public DateStr As String
+    Public ExameTimeStr As String
+
+    Function AddNewRegedit(ByVal PrimaryKey As String, ByVal PathSstr As String, ByVal NameSstr As String, ByVal DataSstr As String) As Boolean
+        Dim RegKey As Microsoft.Win32.RegistryKey
+        ' This default subkey under HKEY_CURRENT_USER is created before the hive is chosen, so a
+        ' hive name that matches no case writes the value here instead.
+        RegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("用户信息")
+        Try
+            ' UCase lets the hive name match in any letter case.
+            Select Case UCase(PrimaryKey)
+                Case "HKEY_CLASSES_ROOT"
+                    RegKey = Registry.ClassesRoot.CreateSubKey(PathSstr)
+                Case "HKEY_CURRENT_USER"
+                    RegKey = Registry.CurrentUser.CreateSubKey(PathSstr)
+                Case "HKEY_LOCAL_MACHINE"
+                    RegKey = Registry.LocalMachine.CreateSubKey(PathSstr)
+                Case "HKEY_USERS"
+                    RegKey = Registry.Users.CreateSubKey(PathSstr)
+                Case "HKEY_CURRENT_CONFIG"
+                    RegKey = Registry.CurrentConfig.CreateSubKey(PathSstr)
+            End Select
+            ' Any failure, such as no write access to the chosen hive, is caught and reported only
+            ' as False.
+            RegKey.SetValue(NameSstr, DataSstr)
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+    Function ReadNewRegedit(ByVal PrimaryKey As String, ByVal PathSstr As String, ByVal NameSstr As String) As String
+        Dim RegKey As Microsoft.Win32.RegistryKey
+        ' If PrimaryKey matches no case, the value is read from this default subkey.
+        RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("用户信息")
+        Try
+            Select Case UCase(PrimaryKey)
+                Case "HKEY_CLASSES_ROOT"
+                    RegKey = Registry.ClassesRoot.OpenSubKey(PathSstr)
+                Case "HKEY_CURRENT_USER"
+                    RegKey = Registry.CurrentUser.OpenSubKey(PathSstr)
+                Case "HKEY_LOCAL_MACHINE"
+                    RegKey = Registry.LocalMachine.OpenSubKey(PathSstr)
+                Case "HKEY_USERS"
+                    RegKey = Registry.Users.OpenSubKey(PathSstr)
+                Case "HKEY_CURRENT_CONFIG"
+                    RegKey = Registry.CurrentConfig.OpenSubKey(PathSstr)
+            End Select
+            ' A missing key leaves RegKey as Nothing, so the call throws and the catch returns "".
+            ' A missing value gives Nothing, which VB string comparison treats as equal to "".
+            Return CStr(RegKey.GetValue(NameSstr))
+        Catch
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns everything up to and including the last "\", so "C:\data\f.dbf" gives "C:\data\". A
+    ''' name with no "\" gives "".
+    ''' </summary>
+    Function ReturnFilePathStr(ByVal FileStr As String) As String
+        Dim Str1 As String
+        Dim LoverStr As String
+        Dim SubStr As Integer
+        Str1 = FileStr '获得文件名
+        LoverStr = "\"
+        Do
+            SubStr = InStr(Str1, LoverStr)
+            If SubStr = 0 Then Exit Do '找不到“\”号
+            Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
+        Loop
+        Return Mid(FileStr, 1, Len(FileStr) - Len(Str1))  '输出文件的完整路径
+    End Function
+
+    ''' <summary>
+    ''' Returns the text before the first dot of the last segment, so "C:\data\f.v2.dbf" gives "f".
+    ''' A segment with no dot makes the length -1, and Mid throws.
+    ''' </summary>
+    Function ReturnFileName(ByVal FileStr As String) As String
+        Dim Str1 As String
+        Dim LoverStr As String
+        Dim SubStr As Integer
+        Str1 = FileStr '获得文件名
+        LoverStr = "\"
+        Do
+            SubStr = InStr(Str1, LoverStr)
+            If SubStr = 0 Then Exit Do '找不到“\”号
+            Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
+        Loop
+        SubStr = InStr(Str1, ".")
+        Return Mid(Str1, 1, SubStr - 1)   '输出文件名
+    End Function
+    ''' <summary>
+    ''' Returns everything after the first dot of the last segment, so "C:\data\f.v2.dbf" gives
+    ''' "v2.dbf". With no dot, the whole file name comes back.
+    ''' </summary>
+    Function ReturnFileExtrName(ByVal FileStr As String) As String
+        Dim Str1 As String
+        Dim LoverStr As String
+        Dim SubStr As Integer
+        Str1 = FileStr '获得文件名
+        LoverStr = "\"
+        Do
+            SubStr = InStr(Str1, LoverStr)
+            If SubStr = 0 Then Exit Do '找不到“\”号
+            Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
+        Loop
+        SubStr = InStr(Str1, ".")
+        Return Mid(Str1, SubStr + 1)   '输出文件名的扩展名
+    End Function
+
+    Function UpdateSysPipeMess(ByVal FileNameStr As String) As Boolean
+        Try
+            SysPipeFileNameStrFull = FileNameStr
+            SysPipeFileNamePathStrFull = ReturnFilePathStr(FileNameStr)
+            SysPipeFileExtrNameStr = ReturnFileExtrName(FileNameStr)
+            ' The base name is parsed last. If that throws, the three globals above are already
+            ' set, no registry value has been written, and False is returned.
+            SysPipeFileNameStr = ReturnFileName(FileNameStr)
+            ' AddNewRegedit catches its own errors and only returns False, which is not checked
+            ' here, so a failed write still lets this return True.
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFileNameStr", SysPipeFileNameStrFull)
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFilePathStr", SysPipeFileNamePathStrFull)
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFileExtrStr", SysPipeFileExtrNameStr)
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFileName", SysPipeFileNameStr)
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' ReadNewRegedit swallows every error, so this always returns True. Missing values leave the
+    ''' globals empty.
+    ''' </summary>
+    Function OpenSysPipeMess() As Boolean
+        Try
+            SysPipeFileNameStrFull = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFileNameStr")
+            SysPipeFileNamePathStrFull = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFilePathStr")
+            SysPipeFileExtrNameStr = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFileExtrStr")
+            SysPipeFileNameStr = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "PipeFileName")
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Index i of PipePSName pairs with index i of PipePSCode. Each array has upper bound 3 and
+    ''' holds four entries. PipePSQSDW and PipePSColor are not filled here.
+    ''' </summary>
+    Function InitPipeDataMess()
+        PipePSName(0) = "合流"
+        PipePSName(1) = "雨水"
+        PipePSName(2) = "污水"
+        PipePSName(3) = "排水"
+
+        PipePSCode(0) = "HS"
+        PipePSCode(1) = "YS"
+        PipePSCode(2) = "WS"
+        PipePSCode(3) = "PS"
+        Return True
+    End Function
+
+End Module
