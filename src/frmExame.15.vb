@@ -1,0 +1,265 @@
+Imports System.Data.OleDb
+Imports System.Math
+
+
+Partial Public Class frmExame
+    Inherits System.Windows.Forms.Form
+
+    '--------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Checks the PIPE and CONDUIT tables chosen in ListBoxSelect: each pipe's length against the
+    ''' plane distance of its end points in 坐标, then the pipes at or above PipeLenMax (超长) and
+    ''' at or below PipeLenMin (超短). Returns False, with no report, when neither provider opens
+    ''' the file.
+    ''' </summary>
+    Public Function ExamePipePSLength(ByVal NewFileStr As String, ByVal PipeLenMax As Double, ByVal PipeLenMin As Double) As Boolean
+        Dim FileNaneStr As String = ""
+        Dim FilePathStr As String = ""
+        Dim PipeLen As Double = 0
+        Dim MaxRecordNum As Long = 0
+        Dim CurRecordNum As Long = 0
+        Dim TabNameStr As String
+        Dim WrongStr As String = ""
+        Dim RecordNum As Long = 0
+        Dim PSX As Double = 0
+        Dim PSY As Double = 0
+        Dim PEX As Double = 0
+        Dim PEY As Double = 0
+        Dim PSFind As Boolean
+        Dim PEFind As Boolean
+
+        TabNameStr = ""
+        FileNaneStr = ReturnFileName(NewFileStr)
+        FilePathStr = ReturnFilePathStr(NewFileStr)
+        ExameTimeStr = DateStr & " " & Now.Hour.ToString & "：" & Now.Minute.ToString & "：" & Now.Second.ToString
+        Conn = New OleDbConnection
+        Try
+            Conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source='" & NewFileStr & "';Persist Security Info=False"
+            Conn.Open()
+        Catch
+            Try
+                Conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source='" & NewFileStr & "';Persist Security Info=False"
+                Conn.Open()
+            Catch
+                Conn.Close()
+                Return False
+            End Try
+        End Try
+
+        Try
+            MkDir(FilePathStr & "检查结果\")
+            MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\")
+            MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\")
+        Catch
+            Try
+                MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\")
+                MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\")
+            Catch
+                Try
+                    MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\")
+                Catch
+
+                End Try
+            End Try
+        End Try
+
+        WrongFileNameStr = FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\【5.排水管道超长、超短记录" & "-" & ExameTimeStr & "】.TXT"
+
+        FileOpen(1, WrongFileNameStr, OpenMode.Output, OpenAccess.Write, OpenShare.Default, -1)
+        Print(1, "检查时间：" & Now.ToString & vbNewLine)
+        Print(1, "排水管道超长范围：≥" & Format(PipeLenMax, "#0.0") & "米，超短范围：≤" & Format(PipeLenMin, "#0.0") & "米" & vbNewLine)
+        Print(1, "===========================================================================================" & vbNewLine & vbNewLine)
+        For i As Integer = 0 To (Me.ListBoxSelect.Items.Count - 1) Step 1
+            TabNameStr = Me.ListBoxSelect.Items.Item(i).ToString.ToUpper
+            If Mid(TabNameStr, 4) = "PIPE" Or Mid(TabNameStr, 4) = "CONDUIT" Then
+                Try
+                    objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
+                    objRd = objCmd.ExecuteReader
+                    If objRd.Read Then
+                        MaxRecordNum = objRd("RecNumMax")
+                    End If
+                    objRd.Close()
+                Catch
+
+                End Try
+                RecordNum = 0
+                Try
+                    Dim objCmdPipe As New OleDbCommand("Select * From " & TabNameStr & " Order By Lno", Conn)
+                    Dim objRdPipe As OleDbDataReader
+                    objRdPipe = objCmdPipe.ExecuteReader
+                    CurRecordNum = 0
+                    While objRdPipe.Read
+                        CurRecordNum = CurRecordNum + 1
+                        Application.DoEvents()
+                        Me.ToolStripStatusLabel2.Text = "正在检查排水管道<" & TabNameStr & ">长度记录，请稍候...【" & MaxRecordNum.ToString & "/" & CurRecordNum.ToString & "】"
+                        PDH = objRdPipe("Lno")
+                        BDH = Mid(PDH, 1, 18)
+                        SDH = Mid(PDH, 1, 13) & Mid(PDH, 19, 5)
+                        Try
+                            PipeLen = objRdPipe("PipeLength")
+                        Catch
+                            PipeLen = 0
+                        End Try
+
+                        WrongStr = ""
+                        PSFind = False
+                        PEFind = False
+                        Try
+                            Dim objCmdCoord As New OleDbCommand("Select * From 坐标 Where Exp_No=?", Conn)
+                            objCmdCoord.Parameters.AddWithValue("@Exp_No", BDH)
+                            Dim objRdCoord As OleDbDataReader
+                            objRdCoord = objCmdCoord.ExecuteReader
+                            If objRdCoord.Read Then
+                                PSFind = True
+                                Try
+                                    PSX = objRdCoord("X")
+                                    PSY = objRdCoord("Y")
+                                Catch
+                                    PSX = 0
+                                    PSY = 0
+                                End Try
+                            Else
+                                WrongStr = "起点无坐标记录"
+                            End If
+                        Catch
+
+                        End Try
+
+                        Try
+                            Dim objCmdCoord As New OleDbCommand("Select * From 坐标 Where Exp_No=?", Conn)
+                            objCmdCoord.Parameters.AddWithValue("@Exp_No", SDH)
+                            Dim objRdCoord As OleDbDataReader
+                            objRdCoord = objCmdCoord.ExecuteReader
+                            If objRdCoord.Read Then
+                                PEFind = True
+                                Try
+                                    PEX = objRdCoord("X")
+                                    PEY = objRdCoord("Y")
+                                Catch
+                                    PEX = 0
+                                    PEY = 0
+                                End Try
+                            Else
+                                WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点无坐标记录"
+                            End If
+                        Catch
+
+                        End Try
+
+                        ' The pipe length must equal the plane distance of its two points within
+                        ' 0.01, the tolerance of the height check.
+                        If PSFind And PEFind Then
+                            If Abs(Sqrt((PEX - PSX) ^ 2 + (PEY - PSY) ^ 2) - PipeLen) >= 0.01 Then WrongStr = "管道长度与起终点坐标计算有误"
+                        End If
+
+                        If WrongStr <> "" Then
+                            RecordNum = RecordNum + 1
+                            If RecordNum = 1 Then
+                                Print(1, "===========================================================================================" & vbNewLine)
+                                Print(1, "===========================核对<" & TabNameStr & ">坐标、管道长度===============================" & vbNewLine)
+                            End If
+                            Print(1, Format(RecordNum, "") & ChrW(9) & PDH & ChrW(9) & ChrW(9) & WrongStr & vbNewLine)
+                        End If
+
+                    End While
+                    objRdPipe.Close()
+                    Print(1, vbNewLine)
+
+                Catch
+
+                End Try
+
+                RecordNum = 0
+                Try
+                    objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where PipeLength>=? Order By Lno", Conn)
+                    objCmd.Parameters.AddWithValue("@PipeLenMax", PipeLenMax)
+                    objRd = objCmd.ExecuteReader
+                    Print(1, "===============================<" & TabNameStr & ">管道超长记录=======================================" & vbNewLine)
+                    Do While objRd.Read
+                        Application.DoEvents()
+                        Me.ToolStripStatusLabel2.Text = "正在提取排水管道超长记录，请稍候...【" & TabNameStr & "】"
+                        RecordNum = RecordNum + 1
+                        Print(1, Format(RecordNum, "") & ChrW(9) & objRd("Lno") & ChrW(9) & ChrW(9) & "长度：" & objRd("PipeLength").ToString & vbNewLine)
+                    Loop
+                    objRd.Close()
+                    Print(1, vbNewLine)
+                Catch
+
+                End Try
+                If RecordNum <= 0 Then
+                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，没有发现超长记录。" & vbNewLine)
+                Else
+                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录超长，占" & Format(100 * RecordNum / MaxRecordNum, "#0.00") & "%。" & vbNewLine)
+                End If
+                Print(1, vbNewLine)
+
+                RecordNum = 0
+                Try
+                    objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where PipeLength<=? Order By Lno", Conn)
+                    objCmd.Parameters.AddWithValue("@PipeLenMin", PipeLenMin)
+                    objRd = objCmd.ExecuteReader
+                    Print(1, "===============================<" & TabNameStr & ">管道超短记录=======================================" & vbNewLine)
+                    Do While objRd.Read
+                        Application.DoEvents()
+                        Me.ToolStripStatusLabel2.Text = "正在提取排水管道超短记录，请稍候...【" & TabNameStr & "】"
+                        RecordNum = RecordNum + 1
+                        Print(1, Format(RecordNum, "") & ChrW(9) & objRd("Lno") & ChrW(9) & ChrW(9) & "长度：" & objRd("PipeLength").ToString & vbNewLine)
+                    Loop
+                    objRd.Close()
+                    Print(1, vbNewLine)
+                Catch
+
+                End Try
+                If RecordNum <= 0 Then
+                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，没有发现超短记录。" & vbNewLine)
+                Else
+                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录超短，占" & Format(100 * RecordNum / MaxRecordNum, "#0.00") & "%。" & vbNewLine)
+                End If
+                Print(1, vbNewLine & vbNewLine)
+            End If
+
+        Next
+        FileClose(1)
+
+        Conn.Close()
+        Return True
+
+    End Function
+
+    Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
+        OpenFileDialog1.ShowDialog()
+        TextBoxFile.Text = OpenFileDialog1.FileName
+        ReturnFileExtrName(TextBoxFile.Text)
+        ButtonExame.Enabled = IIf(ListBoxSelect.Items.Count > 0 And Dir(TextBoxFile.Text) <> "" And (Check1.Checked Or Check2.Checked Or Check3.Checked Or Check4.Checked Or Check5.Checked Or Check6.Checked Or Check7.Checked Or Check8.Checked Or Check9.Checked Or Check10.Checked Or Check11.Checked Or Check12.Checked), True, False)
+    End Sub
+
+    Private Sub ListBoxSelect_DoubleClick(sender As Object, e As EventArgs) Handles ListBoxSelect.DoubleClick
+        ListBoxSelect.Items.Remove(ListBoxSelect.SelectedItem)
+        ButtonExame.Enabled = IIf(ListBoxSelect.Items.Count > 0 And Dir(TextBoxFile.Text) <> "" And (Check1.Checked Or Check2.Checked Or Check3.Checked Or Check4.Checked Or Check5.Checked Or Check6.Checked Or Check7.Checked Or Check8.Checked Or Check9.Checked Or Check10.Checked Or Check11.Checked Or Check12.Checked), True, False)
+    End Sub
+
+    Private Sub ListBoxAll_DoubleClick(sender As Object, e As EventArgs) Handles ListBoxAll.DoubleClick
+        If ListBoxAll.SelectedItem Is Nothing Then
+            Exit Sub
+        End If
+        ' An item already chosen is not added a second time.
+        If ListBoxSelect.Items.Contains(ListBoxAll.SelectedItem) Then
+            Exit Sub
+        End If
+        ListBoxSelect.Items.Add(ListBoxAll.SelectedItem)
+        ButtonExame.Enabled = IIf(ListBoxSelect.Items.Count > 0 And Dir(TextBoxFile.Text) <> "" And (Check1.Checked Or Check2.Checked Or Check3.Checked Or Check4.Checked Or Check5.Checked Or Check6.Checked Or Check7.Checked Or Check8.Checked Or Check9.Checked Or Check10.Checked Or Check11.Checked Or Check12.Checked), True, False)
+    End Sub
+
+    Private Sub ButtonAddAll_Click(sender As Object, e As EventArgs) Handles ButtonAddAll.Click
+        ListBoxSelect.Items.Clear()
+        For i = 0 To ListBoxAll.Items.Count - 1
+            ListBoxSelect.Items.Add(ListBoxAll.Items.Item(i))
+        Next
+        ButtonExame.Enabled = IIf(ListBoxSelect.Items.Count > 0 And Dir(TextBoxFile.Text) <> "" And (Check1.Checked Or Check2.Checked Or Check3.Checked Or Check4.Checked Or Check5.Checked Or Check6.Checked Or Check7.Checked Or Check8.Checked Or Check9.Checked Or Check10.Checked Or Check11.Checked Or Check12.Checked), True, False)
+    End Sub
+
+    Private Sub ButtonClearAll_Click(sender As Object, e As EventArgs) Handles ButtonClearAll.Click
+        ListBoxSelect.Items.Clear()
+        ButtonExame.Enabled = IIf(ListBoxSelect.Items.Count > 0 And Dir(TextBoxFile.Text) <> "" And (Check1.Checked Or Check2.Checked Or Check3.Checked Or Check4.Checked Or Check5.Checked Or Check6.Checked Or Check7.Checked Or Check8.Checked Or Check9.Checked Or Check10.Checked Or Check11.Checked Or Check12.Checked), True, False)
+    End Sub
+End Class
