@@ -150,18 +150,18 @@ Module Module1
     End Function
 
     ''' <summary>
-    ''' Returns everything up to and including the last "\", so "C:\data\f.dbf" gives "C:\data\". A
-    ''' name with no "\" gives "".
+    ''' Returns everything up to and including the last path separator ("\" on Windows), so
+    ''' "C:\data\f.dbf" gives "C:\data\". A name with no separator gives "".
     ''' </summary>
     Function ReturnFilePathStr(ByVal FileStr As String) As String
         Dim Str1 As String
         Dim LoverStr As String
         Dim SubStr As Integer
         Str1 = FileStr '获得文件名
-        LoverStr = "\"
+        LoverStr = IO.Path.DirectorySeparatorChar
         Do
             SubStr = InStr(Str1, LoverStr)
-            If SubStr = 0 Then Exit Do '找不到“\”号
+            If SubStr = 0 Then Exit Do '找不到路径分隔符
             Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
         Loop
         Return Mid(FileStr, 1, Len(FileStr) - Len(Str1))  '输出文件的完整路径
@@ -176,10 +176,10 @@ Module Module1
         Dim LoverStr As String
         Dim SubStr As Integer
         Str1 = FileStr '获得文件名
-        LoverStr = "\"
+        LoverStr = IO.Path.DirectorySeparatorChar
         Do
             SubStr = InStr(Str1, LoverStr)
-            If SubStr = 0 Then Exit Do '找不到“\”号
+            If SubStr = 0 Then Exit Do '找不到路径分隔符
             Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
         Loop
         SubStr = InStr(Str1, ".")
@@ -194,10 +194,10 @@ Module Module1
         Dim LoverStr As String
         Dim SubStr As Integer
         Str1 = FileStr '获得文件名
-        LoverStr = "\"
+        LoverStr = IO.Path.DirectorySeparatorChar
         Do
             SubStr = InStr(Str1, LoverStr)
-            If SubStr = 0 Then Exit Do '找不到“\”号
+            If SubStr = 0 Then Exit Do '找不到路径分隔符
             Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
         Loop
         SubStr = InStr(Str1, ".")
