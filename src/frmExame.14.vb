@@ -62,7 +62,7 @@ Partial Public Class frmExame
         FileOpen(1, WrongFileNameStr, OpenMode.Output, OpenAccess.Write)
         Print(1, "检查时间：" & Now().ToString & vbNewLine)
         Print(1, "======================================================================" & vbNewLine)
-        Print(1, "雨水分区名称及编码存在问题如下：" & vbNewLine)
+        Print(1, "重复点线和孤立管段存在问题如下：" & vbNewLine)
         Print(1, "======================================================================" & vbNewLine)
 
         For TabNum As Integer = 0 To ListBoxSelect.Items.Count - 1

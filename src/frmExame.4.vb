@@ -651,7 +651,7 @@ Partial Public Class frmExame
                                 End If
                                 '检查文本类型结束
                                 ColumnCount2 += 1
-                            Case "OUTFALLTYPE", "POINTPOSITION", "OUTFALL_TYPE", "LJM"
+                            Case "OUTFALLTYPE", "POINTPOSITION", "OUTFALL_TYPE", "FLAP", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
                                     WrongCount += 1

@@ -104,11 +104,9 @@ Partial Public Class frmExame
             ' item is written. Jet/ACE table names are not case-sensitive, so the query still
             ' finds the table.
             TabName = UCase(ListBoxSelect.Items(i))
-            ' The Case below is chosen from Module1.TabNameStr with its first three characters
-            ' dropped, not from the selected item. Every table in this loop therefore goes through
-            ' the same branch. TabName only names the table to open and decides between
-            ' SewageSystem_ID and StormSystem_ID. For example, "PS_MANHOLE" would give "MANHOLE".
-            TabNameStr = Mid(Module1.TabNameStr, 4)
+            ' The Case below is chosen from the table in hand with its first three characters
+            ' dropped. For example, "PS_MANHOLE" gives "MANHOLE".
+            TabNameStr = Mid(TabName, 4)
             ' Lets the form repaint the status label and stay responsive while the scan runs on
             ' the UI thread.
             Application.DoEvents()
@@ -917,7 +915,7 @@ Partial Public Class frmExame
                             End If
                         Case "OUTFALL"
 
-                            ' The Flap, Flap_Diameter, Flap_TopEle, Flap_BotEle and Flap_Material
+                            ' The Flap, Flap_Diameter, Flap_TopEle, Flap_BotEle and Flap_Materail
                             ' fields are required on every outfall row, whatever Flap holds.
                             BDH = objRd("Exp_No")
 
@@ -1001,9 +999,9 @@ Partial Public Class frmExame
                                 ErrTabStr = IIf(ErrTabStr = "", "Flap_BotEle", ErrTabStr & ",Flap_BotEle")
                             End If
 
-                            'Flap_Material      止逆阀材料（REQUIRED）
-                            If objRd("Flap_Material").ToString = "" Then
-                                ErrTabStr = IIf(ErrTabStr = "", "Flap_Material", ErrTabStr & ",Flap_Material")
+                            'Flap_Materail      止逆阀材料（REQUIRED）
+                            If objRd("Flap_Materail").ToString = "" Then
+                                ErrTabStr = IIf(ErrTabStr = "", "Flap_Materail", ErrTabStr & ",Flap_Materail")
                             End If
 
                             'ReceiveWater        接受水体（REQUIRED）

@@ -235,9 +235,9 @@ Partial Public Class frmExame
                     ' tables.
                     Application.DoEvents()
                     ToolStripStatusLabel2.Text = "正在检查表【" & TabNameStr & "】字段内容不规范的记录，请稍候...<" & WrongNum.ToString & ">"
-                    ' Every checked table must have an Lno column. Without it, the read fails and
-                    ' the Catch branch below runs.
-                    PDH = objRd.Item("Lno")
+                    ' Line tables are keyed by Lno, point tables by Exp_No. Without that column the
+                    ' read fails and the Catch branch below runs.
+                    PDH = objRd.Item(IIf(TabField = "PIPE" Or TabField = "CONDUIT" Or TabField = "RIVER", "Lno", "Exp_No"))
                     ErrInfo = ""
 
                     ' The bound is inclusive, so TabFieldNum is the last index checked, not a

@@ -126,8 +126,8 @@ Partial Public Class frmExame
         If Check7.Checked Then Call ExamePipePSFieldTxt(ExamePipeSZDPathStr)
         If Check8.Checked Then Call ExamePipePSJDDM(ExamePipeSZDPathStr)
         If Check9.Checked Then Call ExamePipePSDXBM(ExamePipeSZDPathStr)
-        If Check10.Checked Then Call ExamePipePSYSFQ(ExamePipeSZDPathStr)
-        If Check11.Checked Then Call ExamePipePSWSFQ(ExamePipeSZDPathStr)
+        If Check10.Checked Then Call ExamePipePSWSFQ(ExamePipeSZDPathStr)
+        If Check11.Checked Then Call ExamePipePSYSFQ(ExamePipeSZDPathStr)
         If Check12.Checked Then Call ExamePipePSCFJL(ExamePipeSZDPathStr)
 
         ' A fresh connection is opened so 坐标 can be removed once the checks have finished with it.

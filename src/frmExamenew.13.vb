@@ -85,7 +85,7 @@ Partial Public Class frmExamenew
         FileOpen(1, WrongFileNameStr, OpenMode.Output, OpenAccess.Write, OpenShare.Default)
         Print(1, "检查时间：" & Now.ToString & vbCrLf)
         Print(1, "======================================================================" & vbCrLf)
-        Print(1, "雨水分区名称及编码存在问题如下：" & vbCrLf)
+        Print(1, "重复点线和孤立管段存在问题如下：" & vbCrLf)
         Print(1, "======================================================================" & vbCrLf)
         ' Names are upper-cased so the Select Case below matches whatever case the list holds.
         For i As Integer = 0 To ListBoxSelect.Items.Count - 1

@@ -608,7 +608,7 @@ Partial Public Class frmExamenew
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 validFiledCount = validFiledCount + 1
-                            Case "OUTFALLTYPE", "POINTPOSITION", "OUTFALL_TYPE", "LJM" ' 长整型
+                            Case "OUTFALLTYPE", "POINTPOSITION", "OUTFALL_TYPE", "FLAP", "LJM" ' 长整型
                                 If FieldType <> "INT32" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)

@@ -98,10 +98,9 @@ Partial Public Class frmExamenew
             ' The table name is upper-cased so the comparisons with "HS_PIPE" and "WS_PIPE" below
             ' match whatever case the list holds.
             Table_Str = UCase(ListBoxSelect.Items(I))
-            ' FileBh picks which field list is checked. It takes TabNameStr from its fourth
-            ' character on, so a value such as "HS_PIPE" gives "PIPE". It is read from TabNameStr,
-            ' not Table_Str, so the field list follows TabNameStr.
-            FileBh = Mid(TabNameStr, 4)
+            ' FileBh picks which field list is checked. It takes the table name from its fourth
+            ' character on, so "HS_PIPE" gives "PIPE".
+            FileBh = Mid(Table_Str, 4)
 
             ' DoEvents lets the status label repaint and keeps the window responsive during long
             ' tables. It also lets other UI events run mid-check.
@@ -376,7 +375,7 @@ Partial Public Class frmExamenew
                             If objRd("Flap_Diameter").ToString = "" Then TmpStr = IIf(TmpStr = "", "Flap_Diameter", TmpStr & ",Flap_Diameter")
                             If objRd("Flap_TopEle").ToString = "" Then TmpStr = IIf(TmpStr = "", "Flap_TopEle", TmpStr & ",Flap_TopEle")
                             If objRd("Flap_BotEle").ToString = "" Then TmpStr = IIf(TmpStr = "", "Flap_BotEle", TmpStr & ",Flap_BotEle")
-                            If objRd("Flap_Material").ToString = "" Then TmpStr = IIf(TmpStr = "", "Flap_Material", TmpStr & ",Flap_Material")
+                            If objRd("Flap_Materail").ToString = "" Then TmpStr = IIf(TmpStr = "", "Flap_Materail", TmpStr & ",Flap_Materail")
                             If objRd("ReceiveWater").ToString = "" Then TmpStr = IIf(TmpStr = "", "ReceiveWater", TmpStr & ",ReceiveWater")
                             If objRd("Address").ToString = "" Then TmpStr = IIf(TmpStr = "", "Address", TmpStr & ",Address")
                             If objRd("DataSource").ToString = "" Then TmpStr = IIf(TmpStr = "", "DataSource", TmpStr & ",DataSource")

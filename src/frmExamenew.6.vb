@@ -151,7 +151,7 @@ Partial Public Class frmExamenew
                 End If
                 objRd.Close()
 
-                objCmd = New OleDb.OleDbCommand("Select * From " & PipePSCode(J) & "_CONDUIT Where (Out_Elev-In_Elev)>=" & Format(PipeLenMax, "") & " Order By Lno", Conn)
+                objCmd = New OleDb.OleDbCommand("Select * From " & PipePSCode(J) & "_CONDUIT Where PipeLength>=" & Format(PipeLenMax, "") & " Order By Lno", Conn)
                 objRd = objCmd.ExecuteReader
                 PDH = ""
                 RecID = 1
@@ -257,7 +257,7 @@ Partial Public Class frmExamenew
                 End If
                 objRd.Close()
 
-                objCmd = New OleDb.OleDbCommand("Select * From " & PipePSCode(y) & "_CONDUIT Where (Out_Elev-In_Elev)<=" & Format(PipeLenMin, "") & " Order By Lno", Conn)
+                objCmd = New OleDb.OleDbCommand("Select * From " & PipePSCode(y) & "_CONDUIT Where PipeLength<=" & Format(PipeLenMin, "") & " Order By Lno", Conn)
                 objRd = objCmd.ExecuteReader
                 PDH = ""
                 RecID = 1

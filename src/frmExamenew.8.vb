@@ -221,8 +221,8 @@ Partial Public Class frmExamenew
                     ' tables.
                     Application.DoEvents()
                     ToolStripStatusLabel2.Text = "正在检查表【" & TabNameStr & "】字段内容不规范的记录，请稍候...<" & TotalRecNum.ToString & ">"
-                    ' Lno labels each report line, so every checked table must have that column.
-                    PDH = objRd.Item("Lno")
+                    ' Lno labels each report line of a line table, Exp_No that of a point table.
+                    PDH = objRd.Item(IIf(TabBaseName = "PIPE" Or TabBaseName = "CONDUIT" Or TabBaseName = "RIVER", "Lno", "Exp_No"))
                     ErrInfoStr = ""
                     For FieldNum = 0 To IndexFieldsFind
                         ' This is a substring test on the allowed-values text. Against "1,2,3,4",
