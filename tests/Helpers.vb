@@ -34,11 +34,12 @@ Module Helpers
         Return FilePath
     End Function
 
-    ''' <summary>The text of the one report whose name holds Title, under the database's results folder.</summary>
+    ''' <summary>The lines of the one report whose name holds Title, under the database's results folder.</summary>
     Function Report(ByVal DbPath As String, ByVal Title As String) As String
         Dim Folder As String = Path.Combine(Path.GetDirectoryName(DbPath), "检查结果", Path.GetFileNameWithoutExtension(DbPath), dallenia.Module1.DateStr)
         Dim Files As String() = Directory.GetFiles(Folder, "*" & Title & "*")
         Assert.Single(Files)
-        Return File.ReadAllText(Files(0))
+        ' Blank lines are left out, so each finding follows its heading with a single vbLf.
+        Return String.Join(vbLf, File.ReadAllLines(Files(0)).Where(Function(l) l <> ""))
     End Function
 End Module
