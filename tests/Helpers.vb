@@ -42,4 +42,18 @@ Module Helpers
         ' Blank lines are left out, so each finding follows its heading with a single vbLf.
         Return String.Join(vbLf, File.ReadAllLines(Files(0)).Where(Function(l) l <> ""))
     End Function
+
+    ''' <summary>Clicks or double-clicks a control as the user does, through its own event.</summary>
+    Sub Press(ByVal Target As Control, Optional ByVal Twice As Boolean = False)
+        GetType(Control).GetMethod(IIf(Twice, "OnDoubleClick", "OnClick"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Points CurrentPathStr, which frmExame's Load takes from the test host's folder, at the
+    ''' folder of this build, where the standard database lies beside the program.
+    ''' </summary>
+    Sub BesideTheExe()
+        dallenia.Module1.CurrentPathStr = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"
+        Assert.True(File.Exists(dallenia.Module1.CurrentPathStr & "排水设施数据标准.mdb"))
+    End Sub
 End Module
