@@ -13,6 +13,9 @@ Public Class ExameRun
             F.TextBoxFile.Text = Db
             F.CheckAll.Checked = False
             Press(F.CheckAll)
+            F.ComboBoxGDNL.Text = "0.3"
+            F.ComboBoxGDCC.Text = "50"
+            F.ComboBoxGDCD.Text = "1.0"
             F.ButtonExame.PerformClick()
         End Using
         Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Db)
