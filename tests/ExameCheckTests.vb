@@ -62,6 +62,7 @@ Public Class ExameCheckTests
         Assert.Contains("管段编号<YS202603001000000300002>记录为空的字段包括：Prj_No,", Text)
         Assert.Contains("管段编号<YS202603001000000100002>记录为空的字段包括：Prj_Name,", Text)
         Assert.Contains("检查【YS_OUTFALL】表1条记录，一共发现1条", Text)
+        Assert.Contains(",ServiceLife,", Text)
     End Sub
 
     <Fact>
@@ -114,6 +115,32 @@ Public Class ExameCheckTests
         Dim Text As String = Report(Db, "【8.")
         Assert.Contains("1" & vbTab & "YS1999990990000004", Text)
         Assert.Contains("检查5条记录，一共发现1条记录街道行政区划代码错误，占20.00%。", Text)
+    End Sub
+
+    <Fact>
+    Sub Check8TakesStreetCodesFromTheStandardWhenItHasRows()
+        Dim Other As String = SurveyDb()
+        Using F As New dallenia.frmExame()
+            F.Show()
+            BesideTheExe()
+            Dim Standard As String = "Data Source=" & dallenia.Module1.CurrentPathStr & "排水设施数据标准.mdb"
+            Using Conn As New Mono.Data.Sqlite.SqliteConnection(Standard)
+                Conn.Open()
+                Call New Mono.Data.Sqlite.SqliteCommand("Insert Into 深圳市街道行政区划代码 Values ('99099')", Conn).ExecuteNonQuery()
+                Try
+                    F.TextBoxFile.Text = Other
+                    F.CheckAll.Checked = True
+                    Press(F.CheckAll)
+                    Press(F.Check8)
+                    F.ButtonExame.PerformClick()
+                Finally
+                    Call New Mono.Data.Sqlite.SqliteCommand("Delete From 深圳市街道行政区划代码", Conn).ExecuteNonQuery()
+                End Try
+            End Using
+        End Using
+        Dim Text As String = Report(Other, "【8.")
+        Assert.Contains("检查5条记录，一共发现4条记录街道行政区划代码错误，占80.00%。", Text)
+        Assert.DoesNotContain("YS1999990990000004", Text)
     End Sub
 
     <Fact>

@@ -53,6 +53,21 @@ Public Class ExamenewCheckTests
         Assert.Contains("管段编号<YS202603001000000300002>记录为空的字段包括：Prj_No,", Text)
         Assert.Contains("管段编号<YS202603001000000100002>记录为空的字段包括：Prj_Name,", Text)
         Assert.Contains("检查【YS_OUTFALL】表1条记录", Text)
+        Assert.Contains(",ServiceLife,", Text)
+    End Sub
+
+    <Fact>
+    Sub Check2AsksFewerFieldsOfExistingFacilities()
+        Dim Existing As String = SurveyDb()
+        dallenia.Module1.ExameTypeStr = "存量排水管网入库检查"
+        Using F As New dallenia.frmExamenew()
+            F.Show()
+            F.TextBoxFile.Text = Existing
+            F.ButtonExame.PerformClick()
+        End Using
+        Dim Text As String = Report(Existing, "【2.")
+        Assert.Contains("管段编号<YS202603001000000300002>记录为空的字段包括：Prj_No,", Text)
+        Assert.DoesNotContain("ServiceLife", Text)
     End Sub
 
     <Fact>

@@ -95,14 +95,17 @@ Public Class FormTests
             Press(F.CheckAll)
             Press(F.Check5)
             Press(F.Check10)
+            Press(F.Check2)
+            F.ComboDataType.Text = "存量排水管道"
             F.ComboBoxGDCC.Text = "80"
             F.ComboBoxGDCD.Text = "0.5"
             F.ListBoxSelect.Items.Remove("YS_CONDUIT")
             F.ButtonExame.PerformClick()
         End Using
         Dim Folder As String = Path.Combine(Path.GetDirectoryName(Db), "检查结果", "survey", dallenia.Module1.DateStr)
-        Assert.Equal(2, Directory.GetFiles(Folder).Length)
+        Assert.Equal(3, Directory.GetFiles(Folder).Length)
         Assert.Contains("污水分区名称及编码错误:" & vbTab & "Z9", Report(Db, "【10."))
+        Assert.DoesNotContain("ServiceLife", Report(Db, "【2."))
         Dim Lengths As String = Report(Db, "【5.")
         Assert.Contains("排水管道超长范围：≥80.0米，超短范围：≤0.5米", Lengths)
         Assert.Contains("检查4条记录，没有发现超长记录。", Lengths)
@@ -112,7 +115,7 @@ Public Class FormTests
             F.Show()
             Assert.Equal(Db, F.TextBoxFile.Text)
             Assert.Contains("YS_PIPE", Items(F.ListBoxSelect))
-            Assert.Equal({False, True, False, True}, {F.Check1.Checked, F.Check5.Checked, F.Check6.Checked, F.Check10.Checked})
+            Assert.Equal({False, True, True, False, True}, {F.Check1.Checked, F.Check2.Checked, F.Check5.Checked, F.Check6.Checked, F.Check10.Checked})
             Assert.Equal({"80", "0.5"}, {F.ComboBoxGDCC.Text, F.ComboBoxGDCD.Text})
         End Using
         dallenia.Module1.ExameTypeStr = "存量排水管网入库检查"
