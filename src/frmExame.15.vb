@@ -27,6 +27,9 @@ Partial Public Class frmExame
         Dim PEY As Double = 0
         Dim PSFind As Boolean
         Dim PEFind As Boolean
+        Dim LimitWord As String() = {"超长", "超短"}
+        Dim LimitSql As String() = {">=", "<="}
+        Dim LimitValue As Double() = {PipeLenMax, PipeLenMin}
 
         TabNameStr = ""
         FileNaneStr = ReturnFileName(NewFileStr)
@@ -169,53 +172,33 @@ Partial Public Class frmExame
 
                 End Try
 
-                RecordNum = 0
-                Try
-                    objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where PipeLength>=? Order By Lno", Conn)
-                    objCmd.Parameters.AddWithValue("@PipeLenMax", PipeLenMax)
-                    objRd = objCmd.ExecuteReader
-                    Print(1, "===============================<" & TabNameStr & ">管道超长记录=======================================" & vbNewLine)
-                    Do While objRd.Read
-                        Application.DoEvents()
-                        Me.ToolStripStatusLabel2.Text = "正在提取排水管道超长记录，请稍候...【" & TabNameStr & "】"
-                        RecordNum = RecordNum + 1
-                        Print(1, Format(RecordNum, "") & ChrW(9) & objRd("Lno") & ChrW(9) & ChrW(9) & "长度：" & objRd("PipeLength").ToString & vbNewLine)
-                    Loop
-                    objRd.Close()
-                    Print(1, vbNewLine)
-                Catch
+                ' The over-long list, then the over-short one; each limit counts as listed.
+                For k As Integer = 0 To 1
+                    RecordNum = 0
+                    Try
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where PipeLength" & LimitSql(k) & "? Order By Lno", Conn)
+                        objCmd.Parameters.AddWithValue("@PipeLen", LimitValue(k))
+                        objRd = objCmd.ExecuteReader
+                        Print(1, "===============================<" & TabNameStr & ">管道" & LimitWord(k) & "记录=======================================" & vbNewLine)
+                        Do While objRd.Read
+                            Application.DoEvents()
+                            Me.ToolStripStatusLabel2.Text = "正在提取排水管道" & LimitWord(k) & "记录，请稍候...【" & TabNameStr & "】"
+                            RecordNum = RecordNum + 1
+                            Print(1, Format(RecordNum, "") & ChrW(9) & objRd("Lno") & ChrW(9) & ChrW(9) & "长度：" & objRd("PipeLength").ToString & vbNewLine)
+                        Loop
+                        objRd.Close()
+                        Print(1, vbNewLine)
+                    Catch
 
-                End Try
-                If RecordNum <= 0 Then
-                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，没有发现超长记录。" & vbNewLine)
-                Else
-                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录超长，占" & Format(100 * RecordNum / MaxRecordNum, "#0.00") & "%。" & vbNewLine)
-                End If
+                    End Try
+                    If RecordNum <= 0 Then
+                        Print(1, "检查" & MaxRecordNum.ToString & "条记录，没有发现" & LimitWord(k) & "记录。" & vbNewLine)
+                    Else
+                        Print(1, "检查" & MaxRecordNum.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录" & LimitWord(k) & "，占" & Format(100 * RecordNum / MaxRecordNum, "#0.00") & "%。" & vbNewLine)
+                    End If
+                    Print(1, vbNewLine)
+                Next k
                 Print(1, vbNewLine)
-
-                RecordNum = 0
-                Try
-                    objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where PipeLength<=? Order By Lno", Conn)
-                    objCmd.Parameters.AddWithValue("@PipeLenMin", PipeLenMin)
-                    objRd = objCmd.ExecuteReader
-                    Print(1, "===============================<" & TabNameStr & ">管道超短记录=======================================" & vbNewLine)
-                    Do While objRd.Read
-                        Application.DoEvents()
-                        Me.ToolStripStatusLabel2.Text = "正在提取排水管道超短记录，请稍候...【" & TabNameStr & "】"
-                        RecordNum = RecordNum + 1
-                        Print(1, Format(RecordNum, "") & ChrW(9) & objRd("Lno") & ChrW(9) & ChrW(9) & "长度：" & objRd("PipeLength").ToString & vbNewLine)
-                    Loop
-                    objRd.Close()
-                    Print(1, vbNewLine)
-                Catch
-
-                End Try
-                If RecordNum <= 0 Then
-                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，没有发现超短记录。" & vbNewLine)
-                Else
-                    Print(1, "检查" & MaxRecordNum.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录超短，占" & Format(100 * RecordNum / MaxRecordNum, "#0.00") & "%。" & vbNewLine)
-                End If
-                Print(1, vbNewLine & vbNewLine)
             End If
 
         Next

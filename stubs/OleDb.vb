@@ -188,17 +188,21 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Function Fill(ByVal Table As DataTable) As Integer
-            Using Adapter As New SqliteDataAdapter(SelectCommand.Build())
-                Adapter.MissingSchemaAction = MissingSchemaAction
+            Using Adapter As SqliteDataAdapter = Build()
                 Return Adapter.Fill(Table)
             End Using
         End Function
 
         Public Function Fill(ByVal Data As DataSet) As Integer
-            Using Adapter As New SqliteDataAdapter(SelectCommand.Build())
-                Adapter.MissingSchemaAction = MissingSchemaAction
+            Using Adapter As SqliteDataAdapter = Build()
                 Return Adapter.Fill(Data)
             End Using
+        End Function
+
+        Private Function Build() As SqliteDataAdapter
+            Dim Adapter As New SqliteDataAdapter(SelectCommand.Build())
+            Adapter.MissingSchemaAction = MissingSchemaAction
+            Return Adapter
         End Function
     End Class
 
