@@ -13,7 +13,7 @@ Partial Public Class frmExame
     ''' the file.
     ''' </summary>
     Public Function ExamePipePSLength(ByVal NewFileStr As String, ByVal PipeLenMax As Double, ByVal PipeLenMin As Double) As Boolean
-        Dim FileNaneStr As String = ""
+        Dim FileNameStr As String = ""
         Dim FilePathStr As String = ""
         Dim PipeLen As Double = 0
         Dim MaxRecordNum As Long = 0
@@ -32,7 +32,7 @@ Partial Public Class frmExame
         Dim LimitValue As Double() = {PipeLenMax, PipeLenMin}
 
         TabNameStr = ""
-        FileNaneStr = ReturnFileName(NewFileStr)
+        FileNameStr = ReturnFileName(NewFileStr)
         FilePathStr = ReturnFilePathStr(NewFileStr)
         ExameTimeStr = DateStr & " " & Now.Hour.ToString & "：" & Now.Minute.ToString & "：" & Now.Second.ToString
         Conn = New OleDbConnection
@@ -51,22 +51,22 @@ Partial Public Class frmExame
 
         Try
             MkDir(FilePathStr & "检查结果\")
-            MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\")
-            MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\")
+            MkDir(FilePathStr & "检查结果\" & FileNameStr & "\")
+            MkDir(FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\")
         Catch
             Try
-                MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\")
-                MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\")
+                MkDir(FilePathStr & "检查结果\" & FileNameStr & "\")
+                MkDir(FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\")
             Catch
                 Try
-                    MkDir(FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\")
+                    MkDir(FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\")
                 Catch
 
                 End Try
             End Try
         End Try
 
-        WrongFileNameStr = FilePathStr & "检查结果\" & FileNaneStr & "\" & DateStr & "\【5.排水管道超长、超短记录" & "-" & ExameTimeStr & "】.TXT"
+        WrongFileNameStr = FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\【5.排水管道超长、超短记录" & "-" & ExameTimeStr & "】.TXT"
 
         FileOpen(1, WrongFileNameStr, OpenMode.Output, OpenAccess.Write, OpenShare.Default, -1)
         Print(1, "检查时间：" & Now.ToString & vbNewLine)
