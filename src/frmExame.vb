@@ -24,6 +24,8 @@ Partial Public Class frmExame
             MsgBox("找不到【排水设施数据标准.mdb】数据库文件，请确认后再检查！")
             Exit Sub
         End If
+        ' Saved before the groups are disabled, which would make the limit boxes read as disabled.
+        Call SaveExameMenuMess()
         ButtonClose.Text = "终止/取消"
         ButtonExame.Enabled = False
         GroupBox2.Enabled = False
@@ -32,8 +34,6 @@ Partial Public Class frmExame
 
         ExamePipeSZDPathStr = TextBoxFile.Text
         Call UpdateSysPipeMess(ExamePipeSZDPathStr)
-
-        Call SaveExameMenuMess()
 
         ' The parts are not zero-padded, so a month of 3 gives "3", not "03". The time uses
         ' full-width colons.

@@ -93,6 +93,7 @@ Public Class FormTests
             F.TextBoxFile.Text = Db
             F.CheckAll.Checked = True
             Press(F.CheckAll)
+            Press(F.Check4)
             Press(F.Check5)
             Press(F.Check10)
             Press(F.Check2)
@@ -103,7 +104,7 @@ Public Class FormTests
             F.ButtonExame.PerformClick()
         End Using
         Dim Folder As String = Path.Combine(Path.GetDirectoryName(Db), "检查结果", "survey", dallenia.Module1.DateStr)
-        Assert.Equal(3, Directory.GetFiles(Folder).Length)
+        Assert.Equal(4, Directory.GetFiles(Folder).Length)
         Assert.Contains("污水分区名称及编码错误:" & vbTab & "Z9", Report(Db, "【10."))
         Assert.DoesNotContain("ServiceLife", Report(Db, "【2."))
         Dim Lengths As String = Report(Db, "【5.")
@@ -117,6 +118,7 @@ Public Class FormTests
             Assert.Contains("YS_PIPE", Items(F.ListBoxSelect))
             Assert.Equal({False, True, True, False, True}, {F.Check1.Checked, F.Check2.Checked, F.Check5.Checked, F.Check6.Checked, F.Check10.Checked})
             Assert.Equal({"80", "0.5"}, {F.ComboBoxGDCC.Text, F.ComboBoxGDCD.Text})
+            Assert.Equal({True, True, True}, {F.ComboBoxGDNL.Enabled, F.ComboBoxGDCC.Enabled, F.ComboBoxGDCD.Enabled})
         End Using
         dallenia.Module1.ExameTypeStr = "存量排水管网入库检查"
         Using F As New dallenia.frmExamenew()
