@@ -21,12 +21,12 @@ Partial Public Class frmExame
         Dim TabNameStr As String
         Dim WrongStr As String = ""
         Dim RecordNum As Long = 0
-        Dim PSX As Double = 0
-        Dim PSY As Double = 0
-        Dim PEX As Double = 0
-        Dim PEY As Double = 0
-        Dim PSFind As Boolean
-        Dim PEFind As Boolean
+        ' Index 0 is the start point, 1 the end point.
+        Dim PointNo As String() = New String(1) {}
+        Dim PointWord As String() = {"起点", "终点"}
+        Dim PX As Double() = New Double(1) {}
+        Dim PY As Double() = New Double(1) {}
+        Dim PFind As Boolean() = New Boolean(1) {}
         Dim LimitWord As String() = {"超长", "超短"}
         Dim LimitSql As String() = {">=", "<="}
         Dim LimitValue As Double() = {PipeLenMax, PipeLenMin}
@@ -96,8 +96,8 @@ Partial Public Class frmExame
                         Application.DoEvents()
                         Me.ToolStripStatusLabel2.Text = "正在检查排水管道<" & TabNameStr & ">长度记录，请稍候...【" & MaxRecordNum.ToString & "/" & CurRecordNum.ToString & "】"
                         PDH = objRdPipe("Lno")
-                        BDH = Mid(PDH, 1, 18)
-                        SDH = Mid(PDH, 1, 13) & Mid(PDH, 19, 5)
+                        PointNo(0) = Mid(PDH, 1, 18)
+                        PointNo(1) = Mid(PDH, 1, 13) & Mid(PDH, 19, 5)
                         Try
                             PipeLen = objRdPipe("PipeLength")
                         Catch
@@ -105,54 +105,34 @@ Partial Public Class frmExame
                         End Try
 
                         WrongStr = ""
-                        PSFind = False
-                        PEFind = False
-                        Try
-                            Dim objCmdCoord As New OleDbCommand("Select * From 坐标 Where Exp_No=?", Conn)
-                            objCmdCoord.Parameters.AddWithValue("@Exp_No", BDH)
-                            Dim objRdCoord As OleDbDataReader
-                            objRdCoord = objCmdCoord.ExecuteReader
-                            If objRdCoord.Read Then
-                                PSFind = True
-                                Try
-                                    PSX = objRdCoord("X")
-                                    PSY = objRdCoord("Y")
-                                Catch
-                                    PSX = 0
-                                    PSY = 0
-                                End Try
-                            Else
-                                WrongStr = "起点无坐标记录"
-                            End If
-                        Catch
+                        For p As Integer = 0 To 1
+                            PFind(p) = False
+                            Try
+                                Dim objCmdCoord As New OleDbCommand("Select * From 坐标 Where Exp_No=?", Conn)
+                                objCmdCoord.Parameters.AddWithValue("@Exp_No", PointNo(p))
+                                Dim objRdCoord As OleDbDataReader
+                                objRdCoord = objCmdCoord.ExecuteReader
+                                If objRdCoord.Read Then
+                                    PFind(p) = True
+                                    Try
+                                        PX(p) = objRdCoord("X")
+                                        PY(p) = objRdCoord("Y")
+                                    Catch
+                                        PX(p) = 0
+                                        PY(p) = 0
+                                    End Try
+                                Else
+                                    WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & PointWord(p) & "无坐标记录"
+                                End If
+                            Catch
 
-                        End Try
-
-                        Try
-                            Dim objCmdCoord As New OleDbCommand("Select * From 坐标 Where Exp_No=?", Conn)
-                            objCmdCoord.Parameters.AddWithValue("@Exp_No", SDH)
-                            Dim objRdCoord As OleDbDataReader
-                            objRdCoord = objCmdCoord.ExecuteReader
-                            If objRdCoord.Read Then
-                                PEFind = True
-                                Try
-                                    PEX = objRdCoord("X")
-                                    PEY = objRdCoord("Y")
-                                Catch
-                                    PEX = 0
-                                    PEY = 0
-                                End Try
-                            Else
-                                WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点无坐标记录"
-                            End If
-                        Catch
-
-                        End Try
+                            End Try
+                        Next p
 
                         ' The pipe length must equal the plane distance of its two points within
                         ' 0.01, the tolerance of the height check.
-                        If PSFind And PEFind Then
-                            If Abs(Sqrt((PEX - PSX) ^ 2 + (PEY - PSY) ^ 2) - PipeLen) >= 0.01 Then WrongStr = "管道长度与起终点坐标计算有误"
+                        If PFind(0) And PFind(1) Then
+                            If Abs(Sqrt((PX(1) - PX(0)) ^ 2 + (PY(1) - PY(0)) ^ 2) - PipeLen) >= 0.01 Then WrongStr = "管道长度与起终点坐标计算有误"
                         End If
 
                         If WrongStr <> "" Then
