@@ -241,6 +241,38 @@ Module Module1
     End Function
 
     ''' <summary>
+    ''' Notes in report file 1 that the check of TabName stopped on the error just caught, so the
+    ''' table is not shown as clean, and closes the reader the error left open, if any.
+    ''' </summary>
+    Sub PrintExameError(ByVal TabName As String, ByVal Reader As OleDbDataReader)
+        If Not Reader Is Nothing Then Reader.Close()
+        Print(1, "【" & TabName & "】检查出错，未能检查完毕：" & Err.Description & vbCrLf)
+    End Sub
+
+    ''' <summary>
+    ''' True when Value is a whole entry of the allowed list, one of its "/" alternatives, or the
+    ''' code or label of an entry written "code-label", "code、label" or "code(label)": for
+    ''' "1-圆形；2-矩形", "2", "矩形" and "2-矩形" pass, "形" and "1-圆形；2" do not. An empty value
+    ''' passes, as check 2 reports the fields left empty.
+    ''' </summary>
+    Function FieldValueAllowed(ByVal AllowedStr As String, ByVal Value As String) As Boolean
+        If Value = "" Then Return True
+        For Each Entry As String In AllowedStr.Split(","c, "；"c, "，"c)
+            Dim Names As New List(Of String)(Entry.Split("/"c))
+            Names.Add(Entry)
+            Dim Cut As Integer = Entry.IndexOfAny({"-"c, "、"c, "("c, "（"c}, Math.Min(1, Entry.Length))
+            If Cut > 0 Then
+                Dim Label As String = Entry.Substring(Cut + 1).Trim(" "c, "("c, ")"c, "（"c, "）"c)
+                Names.Add(Entry.Substring(0, Cut).Trim())
+                Names.Add(Label)
+                Names.AddRange(Label.Split("、"c, "/"c))
+            End If
+            If Names.Contains(Value) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Index i of PipePSName pairs with index i of PipePSCode. Each array has upper bound 3 and
     ''' holds four entries. PipePSQSDW and PipePSColor are not filled here.
     ''' </summary>

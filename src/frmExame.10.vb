@@ -6,7 +6,7 @@ Partial Public Class frmExame
     ''' <summary>
     ''' Checks the street code of every record in each table listed in ListBoxSelect and writes one
     ''' report per run. Returns False only when the survey database cannot be opened; a failing
-    ''' table still ends in True.
+    ''' table is noted in the report and still ends in True.
     ''' </summary>
     Public Function ExamePipePSJDDM(ByVal NewFileStr As String) As Boolean
         Dim DBBM As String = ""
@@ -126,8 +126,9 @@ Partial Public Class frmExame
             ' matching neither get no section in the report.
             TableKindStr = Mid(TabNameStr, 4)           '取得表名字！
             '检查总记录数！
+            ' Reset so a failed count does not carry the previous table's total.
+            RECNUMMAX = 0
             Try
-                ' If this count fails, RECNUMMAX keeps the value from the previous table.
                 objCmd = New OleDbCommand("Select Count(*) as RecNumMax " & " From " & TabNameStr, Conn)
                 objRd = objCmd.ExecuteReader()               '取出数据
                 If objRd.Read() Then
@@ -144,9 +145,10 @@ Partial Public Class frmExame
                     '提取！
                     Try
                         ' Characters 7 to 11 of Exp_No hold the street code. A record is reported
-                        ' when that text is not found anywhere in the list. Replace doubles any
-                        ' quote so the list stays one SQL string literal.
-                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & Replace(JDDMAllStr, "'", "''") & "',Mid(Exp_No,7,5))=0", Conn)
+                        ' when that text, wrapped in commas, is not a whole entry of the list, so
+                        ' a short or empty piece is reported too. Replace doubles any quote so the
+                        ' list stays one SQL string literal.
+                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'," & Replace(JDDMAllStr, "'", "''") & "',','+Mid(Exp_No,7,5)+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()               '取出数据
                         JDDM = 0
                         Do While objRd.Read()
@@ -176,11 +178,11 @@ Partial Public Class frmExame
                             Print(1, "检查" & RECNUMMAX.ToString & "条记录，一共发现" & JDDM.ToString & "条记录街道行政区划代码错误，占" & Format(100 * JDDM / RECNUMMAX, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
-                        ' Any query error, such as a missing Exp_No column, is reported as if no
-                        ' bad records were found.
+                        ' Any query error, such as a missing Exp_No column, is noted under the
+                        ' table's heading.
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
                         Print(1, "【" & TabNameStr & "】排水管线街道行政区划代码错误的记录如下：" & vbCrLf & vbCrLf)
-                        Print(1, "检查" & RECNUMMAX.ToString & "条记录，没有发现排水管线街道行政区划代码错误的记录！" & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -189,7 +191,7 @@ Partial Public Class frmExame
                     Try
                         ' Line tables keep the code in characters 7 to 11 of Lno instead of
                         ' Exp_No.
-                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & Replace(JDDMAllStr, "'", "''") & "',Mid(Lno,7,5))=0", Conn)
+                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'," & Replace(JDDMAllStr, "'", "''") & "',','+Mid(Lno,7,5)+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()               '取出数据
                         JDDM = 0
                         Do While objRd.Read()
@@ -216,7 +218,7 @@ Partial Public Class frmExame
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
                         Print(1, "【" & TabNameStr & "】排水管线街道行政区划代码错误的记录如下：" & vbCrLf & vbCrLf)
-                        Print(1, "检查" & RECNUMMAX.ToString & "条记录，没有发现排水管线街道行政区划代码错误的记录！" & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)

@@ -109,11 +109,11 @@ Partial Public Class frmExame
                             MHBeforeCountNum = objRd("RecNumMax")
                         End If
                         objRd.Close()
-                        ' Code is searched for inside this comma-wrapped list, and a row is listed
-                        ' as an error only when it is not found. A row whose Code is Null gives
-                        ' Null from Instr, so the filter does not return it and it is not counted
-                        ' as an error.
-                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040501,040503,040504,040505,040506,040507,040508,040509,040510,040512,040525,040526,040527,040528,040529,',Code)=0", Conn)
+                        ' Code, wrapped in commas, is searched for inside this comma-wrapped list,
+                        ' so a row is listed as an error unless its code is a whole entry. A row
+                        ' whose Code is Null gives Null from Instr, so the filter does not return
+                        ' it and it is not counted as an error.
+                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040501,040503,040504,040505,040506,040507,040508,040509,040510,040512,040525,040526,040527,040528,040529,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         ' RecID only drives the progress number in the status bar.
                         RecID = 1
@@ -154,6 +154,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -166,7 +167,7 @@ Partial Public Class frmExame
                             MHBeforeCountNum = objRd("RecNumMax")
                         End If
                         objRd.Close()
-                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040502,040522,040523,040604,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040502,040522,040523,040604,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         While objRd.Read
@@ -197,6 +198,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -209,7 +211,7 @@ Partial Public Class frmExame
                             MHBeforeCountNum = objRd("RecNumMax")
                         End If
                         objRd.Close()
-                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040514,040603,040618,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040514,040603,040618,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         While objRd.Read
@@ -240,6 +242,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -252,7 +255,7 @@ Partial Public Class frmExame
                             MHBeforeCountNum = objRd("RecNumMax")
                         End If
                         objRd.Close()
-                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040601,040602,040605,040606,040607,040608,040609,040610,040611,040612,040613,040614,040615,040616,040617,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040601,040602,040605,040606,040607,040608,040609,040610,040611,040612,040613,040614,040615,040616,040617,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         While objRd.Read
@@ -283,6 +286,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -299,7 +303,7 @@ Partial Public Class frmExame
                         End If
                         objRd.Close()
                         ' Valves allow exactly one code.
-                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040513,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040513,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         While objRd.Read
@@ -330,6 +334,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -347,7 +352,7 @@ Partial Public Class frmExame
                         objRd.Close()
                         ' A code can be allowed in more than one layer. 040525 is also allowed for
                         ' manholes and 040614 for feature points.
-                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040525,040532,040614,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040525,040532,040614,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         While objRd.Read
@@ -378,6 +383,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)
@@ -391,14 +397,17 @@ Partial Public Class frmExame
                         End If
                         objRd.Close()
                         ' The allowed pipe code depends on the two-letter network prefix of the
-                        ' table. Only HS, PS, YS and WS get a pipe-code query here.
+                        ' table. Only HS, PS, YS and WS have one; a table of any other prefix gets
+                        ' no section, as a table of no listed layer.
                         Select Case Mid(TabNameStr, 1, 2)
                             Case "HS", "PS"
-                                objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040200,',Code)=0", Conn)
+                                objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040200,',','+Code+',')=0", Conn)
                             Case "YS"
-                                objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040000,',Code)=0", Conn)
+                                objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040000,',','+Code+',')=0", Conn)
                             Case "WS"
-                                objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040100,',Code)=0", Conn)
+                                objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040100,',','+Code+',')=0", Conn)
+                            Case Else
+                                Continue For
                         End Select
 
                         objRd = objCmd.ExecuteReader()
@@ -442,6 +451,7 @@ Partial Public Class frmExame
                             Print(1, "管线检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管线对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf & vbCrLf)

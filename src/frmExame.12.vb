@@ -113,12 +113,12 @@ Partial Public Class frmExame
             TableName = Mid(TabNameStr, 4)
             FacTypeStr = Mid(TabNameStr, 1, 2)
             '检查有没有污水分区名称及编码出现了错误
+            ' Reset so a failed count does not carry the previous table's total.
+            RecNumMax = 0
             Try
                 objCmd = New System.Data.OleDb.OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                 objRd = objCmd.ExecuteReader
                 If objRd.Read Then
-                    ' RecNumMax is not reset per table, so a failed count leaves the previous
-                    ' table's total in place.
                     RecNumMax = objRd("RecNumMax")
                 End If
                 objRd.Close()
@@ -127,10 +127,11 @@ Partial Public Class frmExame
             ' Tables of other types are counted but not checked.
             If FacTypeStr = "WS" Or FacTypeStr = "HS" Or FacTypeStr = "PS" Then
                 Try
-                    ' A record counts as wrong only when SewageSystem_ID appears nowhere inside
-                    ' either comma-joined list. Instr tests containment rather than whole-entry
-                    ' equality, so a value matching part of any entry is also accepted.
-                    objCmd = New System.Data.OleDb.OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & SewageSystemIDStr & "',SewageSystem_ID)=0 And Instr(1,'" & SewageSystemStr & "',SewageSystem_ID)=0", Conn)
+                    ' A record counts as wrong when SewageSystem_ID is empty or is a whole entry of
+                    ' neither comma-joined list, which are passed as parameters.
+                    objCmd = New System.Data.OleDb.OleDbCommand("Select *  From " & TabNameStr & " Where (Instr(1,?,','+SewageSystem_ID+',')=0 And Instr(1,?,','+SewageSystem_ID+',')=0) Or SewageSystem_ID Is Null", Conn)
+                    objCmd.Parameters.AddWithValue("@Names", "," & SewageSystemIDStr)
+                    objCmd.Parameters.AddWithValue("@Codes", "," & SewageSystemStr)
                     objRd = objCmd.ExecuteReader
                     Dim RecNum As Long = 0
                     While objRd.Read
@@ -163,11 +164,11 @@ Partial Public Class frmExame
                         Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & RecNum.ToString & "条记录污水分区名称及编码错误，占" & Format(100 * RecNum / RecNumMax, "#0.00") & "%。" & vbCrLf)
                     End If
                 Catch
-                    ' A failed query, including one broken by a quote inside a list value, falls
-                    ' here and writes the same "no errors found" text.
+                    ' A failed query, such as one on a missing column, is noted under the
+                    ' table's heading.
                     Print(1, "----------------------------------------------------------------------" & vbCrLf)
                     Print(1, "【" & TabNameStr & "】污水分区名称及编码错误的记录如下：" & vbCrLf & vbCrLf)
-                    Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现污水分区名称及编码错误的记录！" & vbCrLf)
+                    Call PrintExameError(TabNameStr, objRd)
                 End Try
                 Print(1, vbCrLf & vbCrLf)
             End If

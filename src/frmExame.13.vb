@@ -142,10 +142,12 @@ Partial Public Class frmExame
             Select Case TabNameHead
                 Case "YS"
                     Try
-                        ' Instr returns 0 when the text is not found, so a record is listed only
-                        ' when its StormSystem_ID occurs in neither the comma-joined name list nor
-                        ' the code list.
-                        objCmd = New OleDb.OleDbCommand("Select *  From " + TabNameStr + " Where Instr(1,'" + StormNameTotalStr + "',StormSystem_ID)=0 And Instr(1,'" + StormIDTotalStr + "',StormSystem_ID)=0", Conn)
+                        ' Instr returns 0 when the text is not found, so a record is listed when
+                        ' its StormSystem_ID is empty or is a whole entry of neither the
+                        ' comma-joined name list nor the code list, passed as parameters.
+                        objCmd = New OleDb.OleDbCommand("Select *  From " + TabNameStr + " Where (Instr(1,?,','+StormSystem_ID+',')=0 And Instr(1,?,','+StormSystem_ID+',')=0) Or StormSystem_ID Is Null", Conn)
+                        objCmd.Parameters.AddWithValue("@Names", "," + StormNameTotalStr)
+                        objCmd.Parameters.AddWithValue("@Codes", "," + StormIDTotalStr)
                         objRd = objCmd.ExecuteReader
                         NumberStr = 0
                         Do While objRd.Read
@@ -185,7 +187,7 @@ Partial Public Class frmExame
                     Catch
                         Print(1, "----------------------------------------------------------------------" + vbCrLf)
                         Print(1, "【" + TabNameStr + "】雨水分区名称及编码错误的记录如下：" + vbCrLf + vbCrLf)
-                        Print(1, "检查" + RecNumStr.ToString + "条记录，没有发现雨水分区名称及编码错误的记录！" + vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
 
                     Print(1, vbCrLf + vbCrLf)

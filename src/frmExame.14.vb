@@ -115,8 +115,8 @@ Partial Public Class frmExame
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbNewLine)
-                        Print(1, "【" & TabNameStr & "】重复管段的记录如下：" & vbNewLine & vbNewLine)
-                        Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现重复管段的记录！" & vbNewLine)
+                        Print(1, "【" & TabNameStr & "】重复管点的记录如下：" & vbNewLine & vbNewLine)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbNewLine & vbNewLine)
                 Case "PIPE", "CONDUIT", "RIVER"
@@ -148,7 +148,7 @@ Partial Public Class frmExame
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbNewLine)
                         Print(1, "【" & TabNameStr & "】同向重复管段的记录如下：" & vbNewLine & vbNewLine)
-                        Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现同向重复管段的记录！" & vbNewLine)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     '---------------------------------检查反向重复管段
                     Try
@@ -203,7 +203,11 @@ Partial Public Class frmExame
                         Else
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条反向重复管段，占" & Format(100 * WrongNum / RecNumMax, "#0.00") & "%。" & vbNewLine)
                         End If
-                    Catch : End Try
+                    Catch
+                        Print(1, "----------------------------------------------------------------------" & vbNewLine)
+                        Print(1, "【" & TabNameStr & "】反向重复管段的记录如下：" & vbNewLine & vbNewLine)
+                        Call PrintExameError(TabNameStr, objRd)
+                    End Try
 
                     '---------------------------------检查孤立管段
                     Try
@@ -258,7 +262,11 @@ Partial Public Class frmExame
                         Else
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条孤立管段，占" & Format(100 * WrongNum / RecNumMax, "#0.00") & "%。" & vbNewLine)
                         End If
-                    Catch : End Try
+                    Catch
+                        Print(1, "----------------------------------------------------------------------" & vbNewLine)
+                        Print(1, "【" & TabNameStr & "】孤立管段的记录如下：" & vbNewLine & vbNewLine)
+                        Call PrintExameError(TabNameStr, objRd)
+                    End Try
 
                     Print(1, vbNewLine & vbNewLine)
             End Select

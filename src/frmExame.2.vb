@@ -88,9 +88,10 @@ Partial Public Class frmExame
                     Conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source='" & SysPipeFileNameStrFull & "';Persist Security Info=False"
                     Conn.Open()
                 Catch
-                    ' If both providers fail, the load stops here. The lists keep their earlier
-                    ' contents and the button state is not recomputed.
+                    ' If both providers fail, the load stops here with the lists empty and the
+                    ' button disabled, and says so in the status bar.
                     Conn.Close()
+                    ToolStripStatusLabel2.Text = "无法打开数据库【" & SysPipeFileNameStrFull & "】！"
                     Exit Sub
                 End Try
 

@@ -68,7 +68,8 @@ Partial Public Class frmExame
     End Function
 
     Private Sub TextBoxFile_DoubleClick(sender As Object, e As EventArgs) Handles TextBoxFile.DoubleClick
-        OpenFileDialog1.ShowDialog()
+        ' Cancelling the dialog keeps the path that was chosen before.
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' Assigning Text raises TextChanged, which reloads the table lists. That runs before the
         ' enable check below reads ListBoxSelect.
         TextBoxFile.Text = OpenFileDialog1.FileName
@@ -88,7 +89,7 @@ Partial Public Class frmExame
         Try
             ' Jet 4.0 is tried first and ACE 12.0 only if it fails, so .mdb files open through Jet
             ' and .accdb files reach ACE. If both fail, the sub exits with the old table lists and
-            ' the button state unchanged.
+            ' checking disabled.
             Conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source='" & FileName & "';Persist Security Info=False"
             Conn.Open()
         Catch ex As Exception
@@ -97,6 +98,7 @@ Partial Public Class frmExame
                 Conn.Open()
             Catch ex1 As Exception
                 Conn.Close()
+                ButtonExame.Enabled = False
                 Exit Sub
             End Try
         End Try

@@ -114,9 +114,9 @@ Partial Public Class frmExame
 
 
 
-            ' Any error in this block ends the table's section silently. Examples are a missing
-            ' table, or a checked column the table lacks. Lines already printed stay, the summary
-            ' line is not written, and the loop moves on to the next table.
+            ' Any error in this block ends the table's section with a note of the error. Examples
+            ' are a missing table, or a checked column the table lacks. Lines already printed stay,
+            ' the summary line is not written, and the loop moves on to the next table.
             Try
                 '打开表
                 objCmd = New OleDbCommand("Select * From [" & TabName & "]", Conn)
@@ -291,13 +291,13 @@ Partial Public Class frmExame
                             End If
 
                             '雨水
-                            If TabName = "HS_PIPE" Or TabName = "WS_PIPE" Then
+                            If Mid(TabName, 1, 2) = "HS" Or Mid(TabName, 1, 2) = "WS" Then
                                 '污水
                                 If objRd("SewageSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "SewageSystem_ID", ErrTabStr & ",SewageSystem_ID")
                                 End If
                             Else
-                                ' Reached for every table not named HS_PIPE or WS_PIPE. Such
+                                ' Reached for every table whose prefix is not HS or WS. Such
                                 ' tables need StormSystem_ID, and SewageSystem_ID is not checked
                                 ' for them.
                                 If objRd("StormSystem_ID").ToString = "" Then
@@ -506,14 +506,14 @@ Partial Public Class frmExame
                             End If
 
                             '雨水
-                            If TabName = "HS_PIPE" Or TabName = "WS_PIPE" Then
+                            If Mid(TabName, 1, 2) = "HS" Or Mid(TabName, 1, 2) = "WS" Then
                                 '污水
                                 If objRd("SewageSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "SewageSystem_ID", ErrTabStr & ",SewageSystem_ID")
                                 End If
                             Else
-                                ' Same rule as for pipes: only tables named HS_PIPE or WS_PIPE
-                                ' check SewageSystem_ID; all others check StormSystem_ID.
+                                ' Same rule as for pipes: only tables prefixed HS or WS check
+                                ' SewageSystem_ID; all others check StormSystem_ID.
                                 If objRd("StormSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "StormSystem_ID", ErrTabStr & ",StormSystem_ID")
                                 End If
@@ -701,15 +701,13 @@ Partial Public Class frmExame
                             End If
 
                             '雨水
-                            If TabName = "HS_PIPE" Or TabName = "WS_PIPE" Then
+                            If Mid(TabName, 1, 2) = "HS" Or Mid(TabName, 1, 2) = "WS" Then
                                 '污水
                                 If objRd("SewageSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "SewageSystem_ID", ErrTabStr & ",SewageSystem_ID")
                                 End If
                             Else
-                                ' TabName is still compared with the pipe table names here. A
-                                ' manhole table therefore has StormSystem_ID checked unless the
-                                ' table itself is named HS_PIPE or WS_PIPE.
+                                ' The same prefix rule as for pipes.
                                 If objRd("StormSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "StormSystem_ID", ErrTabStr & ",StormSystem_ID")
                                 End If
@@ -871,7 +869,7 @@ Partial Public Class frmExame
                             End If
 
                             '雨水
-                            If TabName = "HS_PIPE" Or TabName = "WS_PIPE" Then
+                            If Mid(TabName, 1, 2) = "HS" Or Mid(TabName, 1, 2) = "WS" Then
                                 '污水
                                 If objRd("SewageSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "SewageSystem_ID", ErrTabStr & ",SewageSystem_ID")
@@ -1055,7 +1053,7 @@ Partial Public Class frmExame
                             End If
 
                             '雨水
-                            If TabName = "HS_PIPE" Or TabName = "WS_PIPE" Then
+                            If Mid(TabName, 1, 2) = "HS" Or Mid(TabName, 1, 2) = "WS" Then
                                 '污水
                                 If objRd("SewageSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "SewageSystem_ID", ErrTabStr & ",SewageSystem_ID")
@@ -1196,7 +1194,7 @@ Partial Public Class frmExame
                             End If
 
                             '雨水
-                            If TabName = "HS_PIPE" Or TabName = "WS_PIPE" Then
+                            If Mid(TabName, 1, 2) = "HS" Or Mid(TabName, 1, 2) = "WS" Then
                                 '污水
                                 If objRd("SewageSystem_ID").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "SewageSystem_ID", ErrTabStr & ",SewageSystem_ID")
@@ -1294,7 +1292,7 @@ Partial Public Class frmExame
                     Print(1, "检查【" & TabName & "】表" & (ExaRecordSum - 1).ToString & "条记录，一共发现" & JLS.ToString & "条<非空字段>的内容是空的记录，占" & Format(100 * JLS / (ExaRecordSum - 1), "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
-
+                Call PrintExameError(TabName, objRd)
             End Try
             ' Written even when the table's Try failed, so sections stay separated by blank lines.
             Print(1, vbCrLf & vbCrLf)
@@ -1304,8 +1302,8 @@ Partial Public Class frmExame
         FileClose(1)
 
         ' The connection is closed after the report file. True is returned even when some tables
-        ' were skipped by the empty Catch above; False means only that the database could not be
-        ' opened.
+        ' ended early in the Catch above, which notes it in the report; False means only that the
+        ' database could not be opened.
         Conn.Close()
         ExamePipePSZDNull = True
     End Function

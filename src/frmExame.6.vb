@@ -160,9 +160,9 @@ Partial Public Class frmExame
             TabNameStr = ListBoxSelect.Items(j).ToString.ToUpper
             GDType = Mid(TabNameStr, 4)
             ' The type name is everything after the first three characters of the table name, and
-            ' it is matched against this list by substring search. The first two characters are
-            ' kept as the type prefix that each code must start with.
-            Select Case ",MANHOLE,COMB,OUTFALL,POINT,WEIR,GATE,VALVE,PUMPSTATION,RETENTION,WWTP,STP,RIVERNODE,FLOOD,DISCHARGER,".Contains(GDType)
+            ' it must be a whole entry of this list. The first two characters are kept as the type
+            ' prefix that each code must start with.
+            Select Case ",MANHOLE,COMB,OUTFALL,POINT,WEIR,GATE,VALVE,PUMPSTATION,RETENTION,WWTP,STP,RIVERNODE,FLOOD,DISCHARGER,".Contains("," & GDType & ",")
                 Case True
                     Try
                         ErrRecCount = 0
@@ -238,6 +238,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & (RecID - 1).ToString & "条记录，一共发现" & ErrRecCount.ToString & "条记录编码错误，占" & Format(100 * ErrRecCount / (RecID - 1), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch ex As Exception
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
             End Select
@@ -251,7 +252,7 @@ Partial Public Class frmExame
         For k = 0 To ListBoxSelect.Items.Count - 1
             TabNameStr = ListBoxSelect.Items(k).ToString.ToUpper
             GDType = Mid(TabNameStr, 4)
-            Select Case ",PIPE,CONDUIT,RIVER,".Contains(GDType)
+            Select Case ",PIPE,CONDUIT,RIVER,".Contains("," & GDType & ",")
                 Case True
                     Try
                         ErrRecCount = 0
@@ -313,6 +314,7 @@ Partial Public Class frmExame
                             Print(1, "检查" & (RecID - 1).ToString & "条记录，一共发现" & ErrRecCount.ToString & "条记录编码错误，占" & Format(100 * ErrRecCount / (RecID - 1), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch ex As Exception
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf)
             End Select
@@ -320,7 +322,7 @@ Partial Public Class frmExame
         FileClose(1)
         Conn.Close()
         ' True means only that the database opened and the report was written. Tables that failed
-        ' inside the loop do not change this result.
+        ' inside the loop are noted in the report and do not change this result.
         ExamePipePSBM = True
     End Function
 End Class

@@ -150,8 +150,9 @@ Partial Public Class frmExame
                             Else
                                 WrongStr = "起点无坐标记录"
                             End If
+                            objRdCoord.Close()
                         Catch
-
+                            WrongStr = "起点坐标检查出错：" & Err.Description
                         End Try
 
                         Try
@@ -174,8 +175,9 @@ Partial Public Class frmExame
                             Else
                                 WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点无坐标记录"
                             End If
+                            objRdCoord.Close()
                         Catch
-
+                            WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点坐标检查出错：" & Err.Description
                         End Try
 
                         If WrongStr <> "" Then

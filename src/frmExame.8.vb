@@ -89,7 +89,7 @@ Partial Public Class frmExame
                             Application.DoEvents()
                             Me.ToolStripStatusLabel2.Text = "正在检查<" & TabNameStr & ">排水管道流向不合理的记录，请稍候...【" & RecID.ToString & "】"
                             ' CStr throws on a null Exp_No. The outer Catch then ends this layer's
-                            ' scan, and its summary line is not written.
+                            ' scan with a note of the error instead of its summary line.
                             PDH = CStr(objRd.Item("Exp_No"))
                             RecNum1 = 0 : RecNum2 = 0
                             '检查管点是否有连线记录，没有的话记录下来
@@ -184,6 +184,7 @@ Partial Public Class frmExame
                             Print(1, "检查<" & TabNameStr & ">" & (RecID - 1).ToString & "条记录，一共发现" & ErrorNum.ToString & "条记录排水流向错误，占" & Format(100 * ErrorNum / (RecID - 1), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     ' These blank lines are written even when the layer's scan ended in the Catch,
                     ' which keeps the sections separated.
@@ -272,6 +273,7 @@ Partial Public Class frmExame
                             Print(1, "检查<" & TabNameStr & ">" & (RecID - 1).ToString & "条记录，一共发现" & ErrorNum.ToString & "条记录排水流向错误，占" & Format(100 * ErrorNum / (RecID - 1), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                 Case "OUTFALL"
@@ -357,6 +359,7 @@ Partial Public Class frmExame
                             Print(1, "检查<" & TabNameStr & ">" & (RecID - 1).ToString & "条记录，一共发现" & ErrorNum.ToString & "条记录排水流向错误，占" & Format(100 * ErrorNum / (RecID - 1), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
 
@@ -366,7 +369,7 @@ Partial Public Class frmExame
 
         Next
         ' The report is closed before the connection. True is returned even when individual layers
-        ' ended early inside their Catch blocks.
+        ' ended early inside their Catch blocks, which note it in the report.
         FileClose(1)
         Conn.Close()
         ExamePipePSLX = True

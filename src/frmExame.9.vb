@@ -176,8 +176,7 @@ Partial Public Class frmExame
                     FieldName(5) = "Struct_Class"
                     FieldValue(5) = "0,1,2,3,4"
                     TabFieldNum = 5
-                ' The inner Select sets TabFieldNum only for PIPE and CONDUIT. For RIVER,
-                ' TabFieldNum keeps the value left by the previous table.
+                ' RIVER is checked on the seven shared line fields at indexes 0 to 6.
                 Case "PIPE", "CONDUIT", "RIVER"
                     FieldName(0) = "Grade"
                     FieldValue(0) = "1,2,3"
@@ -223,6 +222,8 @@ Partial Public Class frmExame
                             FieldName(11) = "Conduit_Type"
                             FieldValue(11) = "1,2,3,4"
                             TabFieldNum = 11
+                        Case Else
+                            TabFieldNum = 6
                     End Select
             End Select
 
@@ -244,11 +245,11 @@ Partial Public Class frmExame
                     ' count. FieldName, FieldValue and TabFieldNum are never cleared between
                     ' tables, so a table matching no case reuses the previous table's list.
                     For j = 0 To TabFieldNum
-                        ' A value passes when its text appears anywhere in the allowed-value
-                        ' string, so an empty or DBNull value always passes. Where labels are
-                        ' listed with codes, the code, the label or both pass. For OutfallShape,
-                        ' "2", "矩形" and "2-矩形" all pass.
-                        If Not FieldValue(j).ToString.Contains(objRd.Item(FieldName(j)).ToString) Then
+                        ' A value passes when it is a whole entry of the allowed-value string,
+                        ' and an empty or DBNull value always passes. Where labels are listed
+                        ' with codes, the code, the label or both pass. For OutfallShape, "2",
+                        ' "矩形" and "2-矩形" all pass.
+                        If Not FieldValueAllowed(FieldValue(j).ToString, objRd.Item(FieldName(j)).ToString) Then
                             ErrInfo = ErrInfo & IIf(ErrInfo = "", "", vbTab) & FieldName(j) & ":" & objRd.Item(FieldName(j)).ToString
                         End If
                     Next
@@ -279,10 +280,9 @@ Partial Public Class frmExame
                     Print(1, "检查" & RecNumMax.ToString() & "条记录，一共发现" & WrongNum.ToString() & "条记录字段填写不规范，占" & Format(100 * WrongNum / RecNumMax, "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
-                '如果没有错误记录，产生一条表示没有错误的记录'
                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                 Print(1, "【" & TabNameStr & "】" & "排水字段填写不规范的记录如下：" & vbCrLf & vbCrLf)
-                Print(1, "检查" & RecNumMax.ToString() & "条记录，没有发现排水字段填写不规范的记录！" & vbCrLf)
+                Call PrintExameError(TabNameStr, objRd)
             End Try
             Print(1, vbCrLf & vbCrLf)
         Next

@@ -68,6 +68,12 @@ Partial Public Class frmExame
                     Conn.Open()
                 Catch
                     Conn.Close()
+                    ToolStripStatusLabel2.Text = "无法打开数据库【" & ExamePipeSZDPathStr & "】，没有检查！"
+                    ButtonClose.Text = "退出"
+                    ButtonExame.Enabled = True
+                    GroupBox2.Enabled = True
+                    GroupBox3.Enabled = True
+                    GroupBox4.Enabled = True
                     Exit Sub
                 End Try
             End Try
@@ -109,10 +115,14 @@ Partial Public Class frmExame
                         Continue For
                 End Select
 
-                ' Each listed point table must have Exp_No, X, Y and High columns. Rows from all
-                ' point tables are appended with no de-duplication.
-                Command = New OleDb.OleDbCommand("Insert INTO 坐标(Exp_No,X,Y,High) Select Exp_No,X,Y,High From " + TableName, Conn)
-                RecordCount = Command.ExecuteNonQuery
+                ' Rows from all point tables are appended with no de-duplication. A table without
+                ' Exp_No, X, Y or High adds none, and checks 4 and 5 then list its points as having
+                ' no coordinate record.
+                Try
+                    Command = New OleDb.OleDbCommand("Insert INTO 坐标(Exp_No,X,Y,High) Select Exp_No,X,Y,High From " + TableName, Conn)
+                    RecordCount = Command.ExecuteNonQuery
+                Catch
+                End Try
             Next
             Conn.Close()
         End If
@@ -142,6 +152,12 @@ Partial Public Class frmExame
                     Conn.Open()
                 Catch
                     Conn.Close()
+                    ToolStripStatusLabel2.Text = "无法打开数据库【" & ExamePipeSZDPathStr & "】，没有删除临时表【坐标】！"
+                    ButtonClose.Text = "退出"
+                    ButtonExame.Enabled = True
+                    GroupBox2.Enabled = True
+                    GroupBox3.Enabled = True
+                    GroupBox4.Enabled = True
                     Exit Sub
                 End Try
             End Try

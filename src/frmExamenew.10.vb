@@ -88,10 +88,11 @@ Partial Public Class frmExamenew
                         End If
                         objRd.Close()
 
-                        ' The code list starts and ends with a comma. Instr returns 0 when Code
-                        ' does not occur in that text, and only those rows are selected as faulty.
-                        ' A Null Code makes Instr return Null, so that row is not selected.
-                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040501,040503,040504,040505,040506,040507,040508,040509,040510,040512,040525,040526,040527,040528,040529,',Code)=0", Conn)
+                        ' The code list starts and ends with a comma. Instr returns 0 when Code,
+                        ' wrapped in commas, is not a whole entry of that text, and only those rows
+                        ' are selected as faulty. A Null Code makes Instr return Null, so that row
+                        ' is not selected.
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040501,040503,040504,040505,040506,040507,040508,040509,040510,040512,040525,040526,040527,040528,040529,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         ' RecID only numbers the progress shown in the status label.
                         RecID = 1
@@ -122,6 +123,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     ' Two blank lines separate the table sections, and they are written even when
                     ' the Try failed.
@@ -137,7 +139,7 @@ Partial Public Class frmExamenew
                         objRd.Close()
 
                         ' An inlet record is correct only with 040502, 040522, 040523 or 040604.
-                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040502,040522,040523,040604,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040502,040522,040523,040604,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         Do While objRd.Read()
@@ -162,6 +164,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                 Case "OUTFALL"
@@ -175,7 +178,7 @@ Partial Public Class frmExamenew
                         objRd.Close()
 
                         ' An outfall record is correct only with 040514, 040603 or 040618.
-                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040514,040603,040618,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040514,040603,040618,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         Do While objRd.Read()
@@ -200,6 +203,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                 Case "POINT"
@@ -212,7 +216,7 @@ Partial Public Class frmExamenew
                         End If
                         objRd.Close()
 
-                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040601,040602,040605,040606,040607,040608,040609,040610,040611,040612,040613,040614,040615,040616,040617,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040601,040602,040605,040606,040607,040608,040609,040610,040611,040612,040613,040614,040615,040616,040617,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         Do While objRd.Read()
@@ -237,6 +241,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
 
@@ -256,7 +261,7 @@ Partial Public Class frmExamenew
                         objRd.Close()
 
                         ' A valve record is correct only with code 040513.
-                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040513,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040513,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         Do While objRd.Read()
@@ -281,6 +286,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
 
@@ -301,7 +307,7 @@ Partial Public Class frmExamenew
 
                         ' Discharger records accept 040525, which manholes also accept, and
                         ' 040614, which feature points also accept.
-                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040525,040532,040614,',Code)=0", Conn)
+                        objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040525,040532,040614,',','+Code+',')=0", Conn)
                         objRd = objCmd.ExecuteReader()
                         RecID = 1
                         Do While objRd.Read()
@@ -326,6 +332,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                 ' Pipe, conduit and river tables are all checked by the same single-code rule for
@@ -341,11 +348,14 @@ Partial Public Class frmExamenew
                         objRd.Close()
                         Select Case Mid(TabNameStr, 1, 2)
                             Case "HS", "PS"
-                                objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040200,',Code)=0", Conn)
+                                objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040200,',','+Code+',')=0", Conn)
                             Case "YS"
-                                objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040000,',Code)=0", Conn)
+                                objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040000,',','+Code+',')=0", Conn)
                             Case "WS"
-                                objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040100,',Code)=0", Conn)
+                                objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Instr(1,',040100,',','+Code+',')=0", Conn)
+                            ' Other prefixes have no pipe code, so the table gets no section.
+                            Case Else
+                                Continue For
                         End Select
 
                         objRd = objCmd.ExecuteReader()
@@ -383,6 +393,7 @@ Partial Public Class frmExamenew
 
 
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
 

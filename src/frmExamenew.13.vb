@@ -316,7 +316,7 @@ Partial Public Class frmExamenew
     ''' already holds.
     ''' </summary>
     Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         TextBoxFile.Text = OpenFileDialog1.FileName
         ReturnFileExtrName(TextBoxFile.Text)
         ' Checking is enabled only when tables are listed and Dir finds the chosen file; Dir

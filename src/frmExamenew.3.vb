@@ -169,9 +169,9 @@ Partial Public Class frmExamenew
                             If objRd("Pipe_Type").ToString = "" Then TmpStr = IIf(TmpStr = "", "Pipe_Type", TmpStr & ",Pipe_Type")
                             If objRd("Status").ToString = "" Then TmpStr = IIf(TmpStr = "", "Status", TmpStr & ",Status")
                             If objRd("Operator").ToString = "" Then TmpStr = IIf(TmpStr = "", "Operator", TmpStr & ",Operator")
-                            ' Only the tables HS_PIPE and WS_PIPE are checked for SewageSystem_ID.
-                            ' Every other table name is checked for StormSystem_ID.
-                            If Table_Str = "HS_PIPE" Or Table_Str = "WS_PIPE" Then
+                            ' Only tables prefixed HS or WS are checked for SewageSystem_ID. Every
+                            ' other table is checked for StormSystem_ID.
+                            If Mid(Table_Str, 1, 2) = "HS" Or Mid(Table_Str, 1, 2) = "WS" Then
                                 If objRd("SewageSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "SewageSystem_ID", TmpStr & ",SewageSystem_ID")
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
@@ -233,9 +233,8 @@ Partial Public Class frmExamenew
                             If objRd("Conduit_Type").ToString = "" Then TmpStr = IIf(TmpStr = "", "Conduit_Type", TmpStr & ",Conduit_Type")
                             If objRd("Status").ToString = "" Then TmpStr = IIf(TmpStr = "", "Status", TmpStr & ",Status")
                             If objRd("Operator").ToString = "" Then TmpStr = IIf(TmpStr = "", "Operator", TmpStr & ",Operator")
-                            ' Any table name other than HS_PIPE or WS_PIPE is checked for
-                            ' StormSystem_ID.
-                            If Table_Str = "HS_PIPE" Or Table_Str = "WS_PIPE" Then
+                            ' Any table not prefixed HS or WS is checked for StormSystem_ID.
+                            If Mid(Table_Str, 1, 2) = "HS" Or Mid(Table_Str, 1, 2) = "WS" Then
                                 If objRd("SewageSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "SewageSystem_ID", TmpStr & ",SewageSystem_ID")
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
@@ -291,9 +290,8 @@ Partial Public Class frmExamenew
                             If objRd("Manhole_Type").ToString = "" Then TmpStr = IIf(TmpStr = "", "Manhole_Type", TmpStr & ",Manhole_Type")
                             If objRd("Status").ToString = "" Then TmpStr = IIf(TmpStr = "", "Status", TmpStr & ",Status")
                             If objRd("Operator").ToString = "" Then TmpStr = IIf(TmpStr = "", "Operator", TmpStr & ",Operator")
-                            ' Any table name other than HS_PIPE or WS_PIPE is checked for
-                            ' StormSystem_ID.
-                            If Table_Str = "HS_PIPE" Or Table_Str = "WS_PIPE" Then
+                            ' Any table not prefixed HS or WS is checked for StormSystem_ID.
+                            If Mid(Table_Str, 1, 2) = "HS" Or Mid(Table_Str, 1, 2) = "WS" Then
                                 If objRd("SewageSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "SewageSystem_ID", TmpStr & ",SewageSystem_ID")
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
@@ -337,9 +335,8 @@ Partial Public Class frmExamenew
                             If objRd("Comb_Type").ToString = "" Then TmpStr = IIf(TmpStr = "", "Comb_Type", TmpStr & ",Comb_Type")
                             If objRd("Status").ToString = "" Then TmpStr = IIf(TmpStr = "", "Status", TmpStr & ",Status")
                             If objRd("Operator").ToString = "" Then TmpStr = IIf(TmpStr = "", "Operator", TmpStr & ",Operator")
-                            ' Any table name other than HS_PIPE or WS_PIPE is checked for
-                            ' StormSystem_ID.
-                            If Table_Str = "HS_PIPE" Or Table_Str = "WS_PIPE" Then
+                            ' Any table not prefixed HS or WS is checked for StormSystem_ID.
+                            If Mid(Table_Str, 1, 2) = "HS" Or Mid(Table_Str, 1, 2) = "WS" Then
                                 If objRd("SewageSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "SewageSystem_ID", TmpStr & ",SewageSystem_ID")
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
@@ -386,9 +383,8 @@ Partial Public Class frmExamenew
                             If objRd("Outfall_Type").ToString = "" Then TmpStr = IIf(TmpStr = "", "Outfall_Type", TmpStr & ",Outfall_Type")
                             If objRd("Status").ToString = "" Then TmpStr = IIf(TmpStr = "", "Status", TmpStr & ",Status")
                             If objRd("Operator").ToString = "" Then TmpStr = IIf(TmpStr = "", "Operator", TmpStr & ",Operator")
-                            ' Any table name other than HS_PIPE or WS_PIPE is checked for
-                            ' StormSystem_ID.
-                            If Table_Str = "HS_PIPE" Or Table_Str = "WS_PIPE" Then
+                            ' Any table not prefixed HS or WS is checked for StormSystem_ID.
+                            If Mid(Table_Str, 1, 2) = "HS" Or Mid(Table_Str, 1, 2) = "WS" Then
                                 If objRd("SewageSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "SewageSystem_ID", TmpStr & ",SewageSystem_ID")
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
@@ -427,9 +423,8 @@ Partial Public Class frmExamenew
                             If objRd("Point_Type").ToString = "" Then TmpStr = IIf(TmpStr = "", "Point_Type", TmpStr & ",Point_Type")
                             If objRd("Status").ToString = "" Then TmpStr = IIf(TmpStr = "", "Status", TmpStr & ",Status")
                             If objRd("Operator").ToString = "" Then TmpStr = IIf(TmpStr = "", "Operator", TmpStr & ",Operator")
-                            ' Any table name other than HS_PIPE or WS_PIPE is checked for
-                            ' StormSystem_ID.
-                            If Table_Str = "HS_PIPE" Or Table_Str = "WS_PIPE" Then
+                            ' Any table not prefixed HS or WS is checked for StormSystem_ID.
+                            If Mid(Table_Str, 1, 2) = "HS" Or Mid(Table_Str, 1, 2) = "WS" Then
                                 If objRd("SewageSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "SewageSystem_ID", TmpStr & ",SewageSystem_ID")
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")

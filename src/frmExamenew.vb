@@ -145,7 +145,8 @@ Partial Public Class frmExamenew
     End Sub
 
     Private Sub TextBoxFile_DoubleClick(sender As Object, e As EventArgs) Handles TextBoxFile.DoubleClick
-        Me.OpenFileDialog1.ShowDialog()
+        ' Cancelling the dialog keeps the path that was chosen before.
+        If Me.OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' This assignment raises TextChanged, which reloads the table lists before the button
         ' state below is computed.
         Me.TextBoxFile.Text = Me.OpenFileDialog1.FileName
@@ -156,7 +157,7 @@ Partial Public Class frmExamenew
 
     ''' <summary>
     ''' This runs on every change, including each keystroke. A path that cannot be opened exits
-    ''' early and leaves the previous lists and button state in place.
+    ''' early and leaves the previous lists in place, with checking disabled.
     ''' </summary>
     Private Sub TextBoxFile_TextChanged(sender As Object, e As EventArgs) Handles TextBoxFile.TextChanged
         Dim strFilename As String
@@ -179,6 +180,7 @@ Partial Public Class frmExamenew
                 conn.Open()
             Catch ex2 As Exception
                 conn.Close()
+                Me.ButtonExame.Enabled = False
                 Exit Sub
             End Try
 
