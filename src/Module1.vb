@@ -98,9 +98,11 @@ Module Module1
 
     Function AddNewRegedit(ByVal PrimaryKey As String, ByVal PathSstr As String, ByVal NameSstr As String, ByVal DataSstr As String) As Boolean
         Dim RegKey As Microsoft.Win32.RegistryKey
+        Dim DefaultKey As Microsoft.Win32.RegistryKey
         ' This default subkey under HKEY_CURRENT_USER is created before the hive is chosen, so a
         ' hive name that matches no case writes the value here instead.
-        RegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("用户信息")
+        DefaultKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("用户信息")
+        RegKey = DefaultKey
         Try
             ' UCase lets the hive name match in any letter case.
             Select Case UCase(PrimaryKey)
@@ -121,13 +123,19 @@ Module Module1
             Return True
         Catch
             Return False
+        Finally
+            ' Both keys are released: the one written and the default opened first.
+            If Not RegKey Is Nothing Then RegKey.Close()
+            DefaultKey.Close()
         End Try
     End Function
 
     Function ReadNewRegedit(ByVal PrimaryKey As String, ByVal PathSstr As String, ByVal NameSstr As String) As String
         Dim RegKey As Microsoft.Win32.RegistryKey
+        Dim DefaultKey As Microsoft.Win32.RegistryKey
         ' If PrimaryKey matches no case, the value is read from this default subkey.
-        RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("用户信息")
+        DefaultKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("用户信息")
+        RegKey = DefaultKey
         Try
             Select Case UCase(PrimaryKey)
                 Case "HKEY_CLASSES_ROOT"
@@ -146,6 +154,10 @@ Module Module1
             Return CStr(RegKey.GetValue(NameSstr))
         Catch
             Return ""
+        Finally
+            ' Both keys are released: the one read and the default opened first.
+            If Not RegKey Is Nothing Then RegKey.Close()
+            If Not DefaultKey Is Nothing Then DefaultKey.Close()
         End Try
     End Function
 
@@ -169,7 +181,7 @@ Module Module1
 
     ''' <summary>
     ''' Returns the text before the first dot of the last segment, so "C:\data\f.v2.dbf" gives "f".
-    ''' A segment with no dot makes the length -1, and Mid throws.
+    ''' A segment with no dot comes back whole.
     ''' </summary>
     Function ReturnFileName(ByVal FileStr As String) As String
         Dim Str1 As String
@@ -183,6 +195,7 @@ Module Module1
             Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
         Loop
         SubStr = InStr(Str1, ".")
+        If SubStr = 0 Then Return Str1
         Return Mid(Str1, 1, SubStr - 1)   '输出文件名
     End Function
     ''' <summary>

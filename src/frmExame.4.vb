@@ -129,7 +129,12 @@ Partial Public Class frmExame
             Adpt.MissingSchemaAction = MissingSchemaAction.AddWithKey
             ' Fill loads every row of the table, not only its schema. The time spent grows with
             ' table size, although only the columns are examined.
-            Adpt.Fill(Dtable_)
+            Try
+                Adpt.Fill(Dtable_)
+            Catch
+                Call PrintExameError(TableNameStr, Nothing)
+                Continue For
+            End Try
             ' This counts every column, including LJM and non-standard fields. It is the figure
             ' shown in the per-table summary, not the valid-field count compared against the
             ' standard.

@@ -109,6 +109,8 @@ Partial Public Class frmExamenew
             TabFlagStr = Mid(TabNameStr, 4)
             TabLXStr = Mid(TabNameStr, 1, 2)
             ''获取表中记录数
+            ' Reset so a failed count does not carry the previous table's total.
+            RecordNum = 0
             Try
                 objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                 objRd = objCmd.ExecuteReader()
@@ -121,11 +123,11 @@ Partial Public Class frmExamenew
             ''检查点线面表已定义的属性字段
             If TabLXStr = "WS" Or TabLXStr = "HS" Or TabLXStr = "PS" Then
                 Try
-                    ' Instr matches substrings, so a value passes if it occurs anywhere in either
-                    ' comma-joined list, even as a fragment of one entry. An empty value also
-                    ' passes, because Instr returns the start position for an empty search string.
-                    ' A Null value makes Instr return Null, so that row is not listed.
-                    objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & XZQHStr & "',SewageSystem_ID)=0 And Instr(1,'" & SewageSystemIDBMStr & "',SewageSystem_ID)=0", Conn)
+                    ' The value, wrapped in commas, must be a whole entry of one of the two
+                    ' comma-joined lists, passed as parameters. An empty or Null value is listed.
+                    objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where (Instr(1,?,','+SewageSystem_ID+',')=0 And Instr(1,?,','+SewageSystem_ID+',')=0) Or SewageSystem_ID Is Null", Conn)
+                    objCmd.Parameters.AddWithValue("@Names", "," & XZQHStr)
+                    objCmd.Parameters.AddWithValue("@Codes", "," & SewageSystemIDBMStr)
                     objRd = objCmd.ExecuteReader()
                     WrongNum = 0
                     While objRd.Read()
@@ -158,11 +160,10 @@ Partial Public Class frmExamenew
                     End If
                 Catch
                     ' Any query failure, such as a missing SewageSystem_ID, Exp_No or Lno column,
-                    ' ends up here and writes the same no-error text as a table with no faulty
-                    ' rows.
+                    ' ends up here and is noted under the table's heading.
                     Print(1, "----------------------------------------------------------------------" & vbCrLf)
                     Print(1, "【" & TabNameStr & "】污水分区名称及编码错误的记录如下：" & vbCrLf & vbCrLf)
-                    Print(1, "检查" & RecordNum.ToString & "条记录，没有发现污水分区名称及编码错误的记录！" & vbCrLf)
+                    Call PrintExameError(TabNameStr, objRd)
                 End Try
                 Print(1, vbCrLf & vbCrLf)
             Else

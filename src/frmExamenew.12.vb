@@ -314,6 +314,8 @@ Partial Public Class frmExamenew
             TabNameStr = ListBoxSelect.Items(id).ToString.ToUpper
             TabName = Mid(TabNameStr, 4)
             TabNameAll = Mid(TabNameStr, 1, 2)
+            ' Reset so a failed count does not carry the previous table's total.
+            RecNum = 0
             Try
                 '首先要检查的内容
                 objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
@@ -330,11 +332,12 @@ Partial Public Class frmExamenew
             '符合检查条件的记录
             If TabNameAll = "YS" Then
                 Try
-                    ' A record is flagged only when InStr finds its StormSystem_ID in neither the
-                    ' name list nor the code list. A result of 0 means the value does not occur
-                    ' anywhere in the joined list text. So one field may hold either a zone name
-                    ' or a zone code.
-                    objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & FileNameTrue & "',StormSystem_ID)=0 And Instr(1,'" & FileNameFalse & "',StormSystem_ID)=0", Conn)
+                    ' A record is flagged when its StormSystem_ID is empty or is a whole entry of
+                    ' neither the name list nor the code list, passed as parameters. So one field
+                    ' may hold either a zone name or a zone code.
+                    objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where (Instr(1,?,','+StormSystem_ID+',')=0 And Instr(1,?,','+StormSystem_ID+',')=0) Or StormSystem_ID Is Null", Conn)
+                    objCmd.Parameters.AddWithValue("@Names", "," & FileNameTrue)
+                    objCmd.Parameters.AddWithValue("@Codes", "," & FileNameFalse)
                     objRd = objCmd.ExecuteReader
                     RecNumWrong = 0
                     Do While objRd.Read
@@ -372,7 +375,7 @@ Partial Public Class frmExamenew
                 Catch
                     Print(1, "----------------------------------------------------------------------" & Chr(13) & Chr(10))
                     Print(1, "【" & TabNameStr & "】雨水分区名称及编码错误的记录如下：" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
-                    Print(1, "检查" & RecNum.ToString & "条记录，没有发现雨水分区名称及编码错误的记录！" & Chr(13) & Chr(10))
+                    Call PrintExameError(TabNameStr, objRd)
                 End Try
                 ' Blank lines separate the sections of consecutive tables in the report.
                 Print(1, Chr(13) & Chr(10) & Chr(13) & Chr(10))

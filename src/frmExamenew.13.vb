@@ -151,8 +151,8 @@ Partial Public Class frmExamenew
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
-                        Print(1, "【" & TabNameStr & "】重复管段的记录如下：" & vbCrLf & vbCrLf)
-                        Print(1, "检查" & RecNumReal.ToString & "条记录，没有发现重复管段的记录！" & vbCrLf)
+                        Print(1, "【" & TabNameStr & "】重复管点的记录如下：" & vbCrLf & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                 Case "PIPE",
@@ -187,7 +187,7 @@ Partial Public Class frmExamenew
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
                         Print(1, "【" & TabNameStr & "】同向重复管段的记录如下：" & vbCrLf & vbCrLf)
-                        Print(1, "检查" & RecNumReal.ToString & "条记录，没有发现同向重复管段的记录！" & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Try
                         objCmd = New OleDbCommand("Select * From " & TabNameStr & " ORDER BY Lno", Conn)
@@ -243,6 +243,9 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & NumA.ToString & "条反向重复管段，占" & Format((100 * NumA) / RecNumReal, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Print(1, "----------------------------------------------------------------------" & vbCrLf)
+                        Print(1, "【" & TabNameStr & "】反向重复管段的记录如下：" & vbCrLf & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Try
                         objCmd = New OleDbCommand("Select * From " & TabNameStr & " ORDER BY Lno", Conn)
@@ -301,6 +304,9 @@ Partial Public Class frmExamenew
                             Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & NumA.ToString & "条孤立管段，占" & Format((100 * NumA) / RecNumReal, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
+                        Print(1, "----------------------------------------------------------------------" & vbCrLf)
+                        Print(1, "【" & TabNameStr & "】孤立管段的记录如下：" & vbCrLf & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                 Case Else

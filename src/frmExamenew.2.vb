@@ -122,7 +122,14 @@ Partial Public Class frmExamenew
             ' AddWithKey makes Fill load schema details, including MaxLength for text columns.
             ' Without it MaxLength stays -1 and every width check below would report an error.
             da.MissingSchemaAction = System.Data.MissingSchemaAction.AddWithKey
-            da.Fill(dt)
+            ' A table that cannot be read is noted and skipped, so the report and connection
+            ' are still closed at the end.
+            Try
+                da.Fill(dt)
+            Catch
+                Call PrintExameError(TableName1, Nothing)
+                Continue For
+            End Try
             ' This total includes every column: standard ones, LJM, and unknown ones. It is what
             ' the per-table summary prints as the number of fields checked, so it can differ from
             ' the valid count. For example, a pipe table with its 39 standard fields plus LJM

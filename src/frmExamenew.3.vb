@@ -110,8 +110,8 @@ Partial Public Class frmExamenew
             Try
                 ' The table name is bracketed so names with spaces or reserved words still form a
                 ' valid query. Select * means every column named in the matching branch must
-                ' exist. A missing column throws at that record, jumps to the empty Catch, and
-                ' that table gets no summary line.
+                ' exist. A missing column throws at that record, jumps to the Catch, and that
+                ' table gets a note of the error instead of its summary line.
                 objCmd = New OleDbCommand("Select * From [" & Table_Str & "]", Conn)
                 objRd = objCmd.ExecuteReader()
                 ' RsCount starts at 1 and is raised once per record read. The status label thus
@@ -491,6 +491,7 @@ gotodian1:
                     Print(1, "检查【" & Table_Str & "】表" & (RsCount - 1).ToString & "条记录，一共发现" & H.ToString & "条<非空字段>的内容是空的记录，占" & Format((100 * H) / (RsCount - 1), "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
+                Call PrintExameError(Table_Str, objRd)
             End Try
 
             ' The blank lines separating tables are written even when the table's read failed
@@ -506,7 +507,7 @@ gotodian1:
         Conn.Close()
 
         ' True means the database opened and the report was written. It does not mean every table
-        ' was read; per-table errors are swallowed inside the loop.
+        ' was read; per-table errors are noted in the report.
         Return True
 
     End Function

@@ -76,13 +76,14 @@ Partial Public Class frmExamenew
 
         For I As Integer = 0 To ListBoxSelect.Items.Count - 1
             TabNameStr = ListBoxSelect.Items.Item(I).ToString.ToUpper
-            ' The first three characters of the table name are dropped. The remainder is matched
-            ' against the point table list, and the first two characters must match the code's
-            ' type prefix.
+            ' The first three characters of the table name are dropped. The remainder must be a
+            ' whole entry of the point table list, and the first two characters must match the
+            ' code's type prefix.
             TableName = Mid(TabNameStr, 4)
-            If ",MANHOLE,COMB,OUTFALL,POINT,WEIR,GATE,VALVE,PUMPSTATION,RETENTION,WWTP,STP,RIVERNODE,FLOOD,DISCHARGER,".Contains(TableName) Then
+            If ",MANHOLE,COMB,OUTFALL,POINT,WEIR,GATE,VALVE,PUMPSTATION,RETENTION,WWTP,STP,RIVERNODE,FLOOD,DISCHARGER,".Contains("," + TableName + ",") Then
                 ' Any error in a table, such as a missing Exp_No field, abandons that table's
-                ' remaining records and its summary. The loop then moves on to the next table.
+                ' remaining records and its summary, with a note of the error. The loop then
+                ' moves on to the next table.
                 Try
                     W = 0
                     objCmd = New OleDbCommand("Select * From [" + TabNameStr + "]", Conn)
@@ -145,6 +146,7 @@ Partial Public Class frmExamenew
                     End If
 
                 Catch
+                    Call PrintExameError(TabNameStr, objRd)
                 End Try
                 Print(1, vbCrLf + vbCrLf)
             End If
@@ -161,9 +163,9 @@ Partial Public Class frmExamenew
             TableName = Mid(TabNameStr, 4)
             ' Line tables use the same code layout as points, but the Lno code must be 23
             ' characters long.
-            If ",PIPE,CONDUIT,RIVER,".Contains(TableName) Then
-                ' As with points, an error here skips the rest of this table without writing its
-                ' summary.
+            If ",PIPE,CONDUIT,RIVER,".Contains("," + TableName + ",") Then
+                ' As with points, an error here skips the rest of this table and notes the error
+                ' instead of its summary.
                 Try
                     W = 0
                     objCmd = New OleDbCommand("Select * From [" + TabNameStr + "]", Conn)
@@ -215,6 +217,7 @@ Partial Public Class frmExamenew
                     End If
 
                 Catch
+                    Call PrintExameError(TabNameStr, objRd)
                 End Try
                 Print(1, vbCrLf)
             End If

@@ -134,6 +134,8 @@ Partial Public Class frmExamenew
                     Print(1, "检查" & PipePSName(I) & "管道" & RecNumMax.ToString & "条记录，一共发现" & Errnum1.ToString & "条记录超长，占" & Format(100 * Errnum1 / RecNumMax, "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
+                ' A layer's missing table ends here with nothing noted; a reader left open is closed.
+                If Not objRd Is Nothing Then objRd.Close()
             End Try
             Print(1, vbCrLf & vbCrLf)
 
@@ -177,6 +179,8 @@ Partial Public Class frmExamenew
                     Print(1, "检查" & PipePSName(J) & "管渠" & RecNumMax.ToString & "条记录，一共发现" & Errnum1.ToString & "条记录超长，占" & Format(100 * Errnum1 / RecNumMax, "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
+                ' A layer's missing table ends here with nothing noted; a reader left open is closed.
+                If Not objRd Is Nothing Then objRd.Close()
             End Try
             Print(1, vbCrLf & vbCrLf)
 
@@ -240,6 +244,8 @@ Partial Public Class frmExamenew
                     Print(1, "检查" & PipePSName(X) & "管道" & RecNumMax.ToString & "条记录，一共发现" & Errnum1.ToString & "条记录超短，占" & Format(100 * Errnum1 / RecNumMax, "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
+                ' A layer's missing table ends here with nothing noted; a reader left open is closed.
+                If Not objRd Is Nothing Then objRd.Close()
             End Try
             Print(1, vbCrLf & vbCrLf)
 
@@ -283,6 +289,8 @@ Partial Public Class frmExamenew
                     Print(1, "检查" & PipePSName(y) & "管渠" & RecNumMax.ToString & "条记录，一共发现" & Errnum1.ToString & "条记录超短，占" & Format(100 * Errnum1 / RecNumMax, "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
+                ' A layer's missing table ends here with nothing noted; a reader left open is closed.
+                If Not objRd Is Nothing Then objRd.Close()
             End Try
             Print(1, vbCrLf & vbCrLf)
 

@@ -84,7 +84,7 @@ Partial Public Class frmExamenew
                             Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在检查<" + TabNameStr + ">排水管道流向不合理的记录，请稍候...【" + RecID.ToString + "】"
                             ' A Null Exp_No makes this cast throw. The outer Catch then ends this
-                            ' table early and skips its summary lines.
+                            ' table early and notes the error instead of its summary lines.
                             PDH = CType(objRd("Exp_No"), String)
                             '==========================================================================================================
                             TmpNum = 0 : BBNum = 0
@@ -165,6 +165,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" + "<" + TabNameStr + ">" + (RecID - 1).ToString + "条记录，一共发现" + WrongNum.ToString + "条记录排水流向错误，占" + Format(100 * WrongNum / (RecID - 1), "#0.00") + "%。" + vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     ' The blank lines are written even when the table query fails, keeping tables
                     ' separated in the report.
@@ -238,6 +239,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" + "<" + TabNameStr + ">" + (RecID - 1).ToString + "条记录，一共发现" + WrongNum.ToString + "条记录排水流向错误，占" + Format(100 * WrongNum / (RecID - 1), "#0.00") + "%。" + vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf + vbCrLf)       '出空白行
                     '==========================================================================================================
@@ -309,6 +311,7 @@ Partial Public Class frmExamenew
                             Print(1, "检查" + "<" + TabNameStr + ">" + (RecID - 1).ToString + "条记录，一共发现" + WrongNum.ToString + "条记录排水流向错误，占" + Format(100 * WrongNum / (RecID - 1), "#0.00") + "%。" + vbCrLf)
                         End If
                     Catch
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf + vbCrLf)       '出空白行
                     '==========================================================================================================

@@ -209,6 +209,9 @@ Partial Public Class frmExamenew
                             FieldContent(11) = "Conduit_Type" '渠段类型：1-矩形沟渠段，2-梯形沟渠段，3-人工河道段，4-自然河道段；
                             FieldContent1(11) = "1,2,3,4"
                             IndexFieldsFind = 11
+                        Case Else
+                            ' RIVER checks only the seven common line fields 0 to 6.
+                            IndexFieldsFind = 6
                     End Select
 
             End Select
@@ -225,9 +228,9 @@ Partial Public Class frmExamenew
                     PDH = objRd.Item(IIf(TabBaseName = "PIPE" Or TabBaseName = "CONDUIT" Or TabBaseName = "RIVER", "Lno", "Exp_No"))
                     ErrInfoStr = ""
                     For FieldNum = 0 To IndexFieldsFind
-                        ' This is a substring test on the allowed-values text. Against "1,2,3,4",
-                        ' the value "2" passes, "5" fails, and "1,2" also passes.
-                        If Not FieldContent1(FieldNum).ToString.Contains(objRd.Item(FieldContent(FieldNum)).ToString) Then
+                        ' The value must be a whole entry of the allowed-values text, or its code
+                        ' or label. Against "1,2,3,4", the value "2" passes, "5" and "1,2" fail.
+                        If Not FieldValueAllowed(FieldContent1(FieldNum).ToString, objRd.Item(FieldContent(FieldNum)).ToString) Then
                             ' Bad fields are joined by tabs, e.g. "Grade:7<tab>Status:9".
                             ErrInfoStr = ErrInfoStr & IIf(ErrInfoStr = "", "", vbTab) & FieldContent(FieldNum) & ":" & objRd.Item(FieldContent(FieldNum)).ToString
                         End If
@@ -258,11 +261,10 @@ Partial Public Class frmExamenew
                     Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & TotalRecNum.ToString & "条记录字段填写不规范，占" & Format((100 * TotalRecNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
-                ' Any error while reading the table lands here and writes the same text as a clean
-                ' table.
+                ' Any error while reading the table lands here and is noted under its heading.
                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                 Print(1, "【" & TabNameStr & "】排水字段填写不规范的记录如下：" & vbCrLf & vbCrLf)
-                Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现排水字段填写不规范的记录！" & vbCrLf)
+                Call PrintExameError(TabNameStr, objRd)
             End Try
             Print(1, vbCrLf & vbCrLf)
         Next

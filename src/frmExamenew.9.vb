@@ -174,9 +174,10 @@ Partial Public Class frmExamenew
                     Try
 
                         ' Characters 7 to 11 of Exp_No are taken as the street code. A record is
-                        ' listed when that text is not found anywhere in JDStr. For example,
-                        ' "03001" at position 7 passes.
-                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & JDStr & "',Mid(Exp_No,7,5))=0", Conn)
+                        ' listed when that text, wrapped in commas, is not a whole entry of JDStr,
+                        ' passed as a parameter. For example, "03001" at position 7 passes.
+                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,?,','+Mid(Exp_No,7,5)+',')=0", Conn)
+                        objCmd.Parameters.AddWithValue("@Codes", "," & JDStr)
                         objRd = objCmd.ExecuteReader
                         ExameNum = 0
 
@@ -215,17 +216,18 @@ Partial Public Class frmExamenew
 
                     Catch
                         ' A failed query, such as one on a table without an Exp_No column, is
-                        ' reported the same way as a table with no errors.
+                        ' noted under the table's heading.
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
                         Print(1, "【" & TabNameStr & "】排水管线街道行政区划代码错误的记录如下：" & vbCrLf & vbCrLf)
-                        Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现排水管线街道行政区划代码错误的记录！" & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
                     '线设施
                 Case "PIPE", "CONDUIT", "RIVER"
                     Try
                         ' Line tables use the same rule on characters 7 to 11 of Lno.
-                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,'" & JDStr & "',Mid(Lno,7,5))=0", Conn)
+                        objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where Instr(1,?,','+Mid(Lno,7,5)+',')=0", Conn)
+                        objCmd.Parameters.AddWithValue("@Codes", "," & JDStr)
                         objRd = objCmd.ExecuteReader
                         ExameNum = 0
 
@@ -261,7 +263,7 @@ Partial Public Class frmExamenew
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
                         Print(1, "【" & TabNameStr & "】排水管线街道行政区划代码错误的记录如下：" & vbCrLf & vbCrLf)
-                        Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现排水管线街道行政区划代码错误的记录！" & vbCrLf)
+                        Call PrintExameError(TabNameStr, objRd)
                     End Try
                     Print(1, vbCrLf & vbCrLf)
             End Select
