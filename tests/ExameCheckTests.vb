@@ -4,20 +4,23 @@
 Public Class ExameRun
     Implements IDisposable
     Public ReadOnly Db As String = SurveyDb()
+    Public ReadOnly Faults As String = FaultsDb()
     Public ReadOnly Left As String()
 
     Public Sub New()
-        Using F As New dallenia.frmExame()
-            F.Show()
-            BesideTheExe()
-            F.TextBoxFile.Text = Db
-            F.CheckAll.Checked = False
-            Press(F.CheckAll)
-            F.ComboBoxGDNL.Text = "0.3"
-            F.ComboBoxGDCC.Text = "50"
-            F.ComboBoxGDCD.Text = "1.0"
-            F.ButtonExame.PerformClick()
-        End Using
+        For Each Survey As String In {Db, Faults}
+            Using F As New dallenia.frmExame()
+                F.Show()
+                BesideTheExe()
+                F.TextBoxFile.Text = Survey
+                F.CheckAll.Checked = False
+                Press(F.CheckAll)
+                F.ComboBoxGDNL.Text = "0.3"
+                F.ComboBoxGDCC.Text = "50"
+                F.ComboBoxGDCD.Text = "1.0"
+                F.ButtonExame.PerformClick()
+            End Using
+        Next
         Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Db)
             Conn.Open()
             Using Cmd As New Mono.Data.Sqlite.SqliteCommand("Select name From sqlite_master Where name='坐标'", Conn)
@@ -38,6 +41,7 @@ Public Class ExameCheckTests
     Public Sub New(ByVal Run As ExameRun)
         Me.Run = Run
         Db = Run.Db
+        Faults = Run.Faults
     End Sub
 
     <Fact>

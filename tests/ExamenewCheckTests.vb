@@ -4,14 +4,17 @@
 Public Class ExamenewRun
     Implements IDisposable
     Public ReadOnly Db As String = SurveyDb()
+    Public ReadOnly Faults As String = FaultsDb()
 
     Public Sub New()
         dallenia.Module1.ExameTypeStr = "新建排水管网入库检查"
-        Using F As New dallenia.frmExamenew()
-            F.Show()
-            F.TextBoxFile.Text = Db
-            F.ButtonExame.PerformClick()
-        End Using
+        For Each Survey As String In {Db, Faults}
+            Using F As New dallenia.frmExamenew()
+                F.Show()
+                F.TextBoxFile.Text = Survey
+                F.ButtonExame.PerformClick()
+            End Using
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -24,6 +27,7 @@ Public Class ExamenewCheckTests
 
     Public Sub New(ByVal Run As ExamenewRun)
         Db = Run.Db
+        Faults = Run.Faults
     End Sub
 
     <Fact>

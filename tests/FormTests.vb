@@ -38,9 +38,10 @@ Public Class FormTests
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxAll))
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxSelect))
             Assert.True(F.ButtonExame.Enabled)
-            ' A path that does not open leaves the lists as they were.
+            ' A path that does not open leaves the lists as they were, but nothing to run.
             F.TextBoxFile.Text = Db & "x"
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxAll))
+            Assert.False(F.ButtonExame.Enabled)
             F.TextBoxFile.Text = Db
             ChooseTables(F.ListBoxAll, F.ListBoxSelect, F.ButtonAddAll, F.ButtonClearAll, F.ButtonExame)
         End Using
@@ -60,8 +61,16 @@ Public Class FormTests
             Assert.True(F.ButtonExame.Enabled)
             F.TextBoxFile.Text = "/nowhere/x.mdb"
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxAll))
+            Assert.False(F.ButtonExame.Enabled)
             F.TextBoxFile.Text = Db
             ChooseTables(F.ListBoxAll, F.ListBoxSelect, F.ButtonAddAll, F.ButtonClearAll, F.ButtonExame)
+            ' A database gone by the time the run opens it leaves the form ready for another.
+            BesideTheExe()
+            Press(F.Check4)
+            File.Move(Db, Db & ".gone")
+            F.ButtonExame.PerformClick()
+            Assert.True(F.ButtonExame.Enabled)
+            Assert.Contains("无法打开数据库", F.ToolStripStatusLabel2.Text)
         End Using
     End Sub
 

@@ -2,8 +2,9 @@
 ''' What both check forms, each through its own code, report alike on the survey.
 ''' </summary>
 Public MustInherit Class SurveyChecks
-    ' The survey that the derived class ran its form over.
+    ' The surveys that the derived class ran its form over.
     Protected Db As String
+    Protected Faults As String
 
     <Fact>
     Sub Check1Structure()
@@ -21,6 +22,10 @@ Public MustInherit Class SurveyChecks
         Assert.Contains("管段编号<YS202603001000000100002>记录为空的字段包括：Prj_Name,", Text)
         Assert.Contains("检查【YS_OUTFALL】表1条记录，一共发现1条", Text)
         Assert.Contains(",ServiceLife,", Text)
+        ' A sewage manhole needs its sewage zone, not the storm zone.
+        Dim Sewage As String = Report(Faults, "【2.").Split(vbLf).Single(Function(l) l.Contains("<WS2026030010000009>"))
+        Assert.Contains(",SewageSystem_ID,", Sewage)
+        Assert.DoesNotContain("StormSystem_ID", Sewage)
     End Sub
 
     <Fact>
@@ -74,6 +79,40 @@ Public MustInherit Class SurveyChecks
         Dim Text As String = Report(Db, "【11.")
         Assert.Contains("1" & vbTab & "YS1999990990000004" & vbTab & "雨水分区名称及编码错误:" & vbTab & "无名分区", Text)
         Assert.Contains("检查5条记录，一共发现1条记录雨水分区名称及编码错误，占20.00%。", Text)
+    End Sub
+
+    <Fact>
+    Sub CodesAndZonesMatchOnlyWholeEntries()
+        Dim Codes As String = Report(Faults, "【9.")
+        Assert.Contains("YS2026030010000001" & vbTab & "管点对象编码【0405】错误", Codes)
+        Assert.Contains("YS202603001000000100002" & vbTab & "管线对象编码【0400】错误", Codes)
+        Assert.DoesNotContain("ZZ_PIPE", Codes)
+        Dim Streets As String = Report(Faults, "【8.")
+        Assert.Contains("1" & vbTab & "YS20260" & vbLf, Streets)
+        Assert.Contains("1" & vbTab & "YS2026" & vbLf, Streets)
+        Dim Sewage As String = Report(Faults, "【10.")
+        Assert.Contains("WS2026030010000001" & vbTab & "污水分区名称及编码错误:" & vbTab & "A01", Sewage)
+        Assert.Contains("WS2026030010000009" & vbTab & "污水分区名称及编码错误:", Sewage)
+        Dim Storm As String = Report(Faults, "【11.")
+        Assert.Contains("YS2026030010000001" & vbTab & "雨水分区名称及编码错误:" & vbTab & "北分区", Storm)
+        Assert.Contains("YS20260" & vbTab & "雨水分区名称及编码错误:", Storm)
+    End Sub
+
+    <Fact>
+    Sub FieldTextMatchesOnlyWholeEntriesAndRiversKeepTheirFields()
+        Dim Text As String = Report(Faults, "【7.")
+        Assert.Contains("YS2026030010000001" & vbTab & "字段内容错误" & vbTab & "WellShape:圆" & vbLf, Text)
+        Assert.Contains("YS202603001000000200001" & vbTab & "字段内容错误" & vbTab & "Grade:9" & vbLf, Text)
+    End Sub
+
+    <Fact>
+    Sub ATableThatFailsItsCheckIsNotedNotShownClean()
+        For Each Title As String In {"【2.", "【3.", "【6.", "【7.", "【8.", "【9.", "【11.", "【12."}
+            Assert.Contains("【YS_POINT】检查出错", Report(Faults, Title))
+        Next
+        Assert.Contains("【WS_POINT】检查出错", Report(Faults, "【10."))
+        ' A river is a line table, not a river node.
+        Assert.DoesNotContain("【YS_RIVER】检查出错", Report(Faults, "【3."))
     End Sub
 
     <Fact>
