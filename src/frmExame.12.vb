@@ -127,8 +127,8 @@ Partial Public Class frmExame
             ' Tables of other types are counted but not checked.
             If FacTypeStr = "WS" Or FacTypeStr = "HS" Or FacTypeStr = "PS" Then
                 Try
-                    ' A record counts as wrong when SewageSystem_ID is empty or is a whole entry of
-                    ' neither comma-joined list, which are passed as parameters.
+                    ' A record counts as wrong when SewageSystem_ID is empty or Null, or is a whole
+                    ' entry of neither comma-joined list, which are passed as parameters.
                     objCmd = New System.Data.OleDb.OleDbCommand("Select *  From " & TabNameStr & " Where (Instr(1,?,','+SewageSystem_ID+',')=0 And Instr(1,?,','+SewageSystem_ID+',')=0) Or SewageSystem_ID Is Null", Conn)
                     objCmd.Parameters.AddWithValue("@Names", "," & SewageSystemIDStr)
                     objCmd.Parameters.AddWithValue("@Codes", "," & SewageSystemStr)

@@ -143,7 +143,7 @@ Partial Public Class frmExame
                 Case "YS"
                     Try
                         ' Instr returns 0 when the text is not found, so a record is listed when
-                        ' its StormSystem_ID is empty or is a whole entry of neither the
+                        ' its StormSystem_ID is empty or Null, or is a whole entry of neither the
                         ' comma-joined name list nor the code list, passed as parameters.
                         objCmd = New OleDb.OleDbCommand("Select *  From " + TabNameStr + " Where (Instr(1,?,','+StormSystem_ID+',')=0 And Instr(1,?,','+StormSystem_ID+',')=0) Or StormSystem_ID Is Null", Conn)
                         objCmd.Parameters.AddWithValue("@Names", "," + StormNameTotalStr)

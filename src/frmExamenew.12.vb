@@ -332,9 +332,9 @@ Partial Public Class frmExamenew
             '符合检查条件的记录
             If TabNameAll = "YS" Then
                 Try
-                    ' A record is flagged when its StormSystem_ID is empty or is a whole entry of
-                    ' neither the name list nor the code list, passed as parameters. So one field
-                    ' may hold either a zone name or a zone code.
+                    ' A record is flagged when its StormSystem_ID is empty or Null, or is a whole
+                    ' entry of neither the name list nor the code list, passed as parameters. So one
+                    ' field may hold either a zone name or a zone code.
                     objCmd = New OleDbCommand("Select *  From " & TabNameStr & " Where (Instr(1,?,','+StormSystem_ID+',')=0 And Instr(1,?,','+StormSystem_ID+',')=0) Or StormSystem_ID Is Null", Conn)
                     objCmd.Parameters.AddWithValue("@Names", "," & FileNameTrue)
                     objCmd.Parameters.AddWithValue("@Codes", "," & FileNameFalse)
