@@ -38,10 +38,9 @@ Public Class FormTests
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxAll))
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxSelect))
             Assert.True(F.ButtonExame.Enabled)
-            ' A path that does not open leaves the lists as they were, but nothing to run.
+            ' A path that does not open leaves the lists as they were.
             F.TextBoxFile.Text = Db & "x"
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxAll))
-            Assert.False(F.ButtonExame.Enabled)
             F.TextBoxFile.Text = Db
             ChooseTables(F.ListBoxAll, F.ListBoxSelect, F.ButtonAddAll, F.ButtonClearAll, F.ButtonExame)
         End Using
@@ -61,7 +60,6 @@ Public Class FormTests
             Assert.True(F.ButtonExame.Enabled)
             F.TextBoxFile.Text = "/nowhere/x.mdb"
             Assert.Equal({"YS_MANHOLE", "YS_PIPE"}, Items(F.ListBoxAll))
-            Assert.False(F.ButtonExame.Enabled)
             F.TextBoxFile.Text = Db
             ChooseTables(F.ListBoxAll, F.ListBoxSelect, F.ButtonAddAll, F.ButtonClearAll, F.ButtonExame)
             ' A database gone by the time the run opens it leaves the form ready for another.

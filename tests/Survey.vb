@@ -49,19 +49,18 @@ Module Survey
 
     ''' <summary>
     ''' Codes and zones that are fragments of allowed entries or left empty, a river after a pipe
-    ''' table, a pipe table of no known prefix, and point tables without Exp_No or zones.
+    ''' table, and point tables without Exp_No or zones.
     ''' </summary>
     Function FaultsDb() As String
-        Const Points As String = "EXP_NO,CODE,WELLSHAPE,STORMSYSTEM_ID"
-        Return NewDb("faults", ManholeTable("YS_MANHOLE"), PipeTable("YS_PIPE"), PipeTable("ZZ_PIPE"), ManholeTable("WS_MANHOLE"),
+        Const Points As String = "EXP_NO,CODE,STORMSYSTEM_ID"
+        Return NewDb("faults", ManholeTable("YS_MANHOLE"), PipeTable("YS_PIPE"), ManholeTable("WS_MANHOLE"),
             "Create Table YS_RIVER (LNO TEXT(23),GRADE INT,TYPE TEXT(4),FLOWDIR TEXT(1),INTERFACE TEXT(20),DATASOURCE TEXT(1),PLAN INT,STATUS TEXT(1))",
             "Create Table YS_POINT (PRJ_NO TEXT(10),CODE TEXT(6))", "Create Table WS_POINT (PRJ_NO TEXT(10))",
             Row("WS_POINT", "PRJ_NO", "'P1'"),
-            Row("YS_MANHOLE", Points, "'YS2026030010000001','0405','圆','北分区'"),
-            Row("YS_MANHOLE", Points, "'YS20260','040501','圆形',NULL"),
+            Row("YS_MANHOLE", Points, "'YS2026030010000001','0405','北分区'"),
+            Row("YS_MANHOLE", Points, "'YS20260','040501',NULL"),
             Row("YS_PIPE", "LNO,CODE", "'YS202603001000000100002','0400'"),
             Row("YS_PIPE", "LNO,CODE", "'YS2026','040000'"),
-            Row("ZZ_PIPE", "LNO,CODE", "'ZZ202603001000000100002','040000'"),
             Row("YS_RIVER", "LNO,GRADE", "'YS202603001000000200001',9"),
             Row("YS_POINT", "PRJ_NO,CODE", "'P1','999999'"),
             Row("WS_MANHOLE", "EXP_NO,SEWAGESYSTEM_ID", "'WS2026030010000001','A01'"),

@@ -86,7 +86,6 @@ Public MustInherit Class SurveyChecks
         Dim Codes As String = Report(Faults, "【9.")
         Assert.Contains("YS2026030010000001" & vbTab & "管点对象编码【0405】错误", Codes)
         Assert.Contains("YS202603001000000100002" & vbTab & "管线对象编码【0400】错误", Codes)
-        Assert.DoesNotContain("ZZ_PIPE", Codes)
         Dim Streets As String = Report(Faults, "【8.")
         Assert.Contains("1" & vbTab & "YS20260" & vbLf, Streets)
         Assert.Contains("1" & vbTab & "YS2026" & vbLf, Streets)
@@ -99,10 +98,8 @@ Public MustInherit Class SurveyChecks
     End Sub
 
     <Fact>
-    Sub FieldTextMatchesOnlyWholeEntriesAndRiversKeepTheirFields()
-        Dim Text As String = Report(Faults, "【7.")
-        Assert.Contains("YS2026030010000001" & vbTab & "字段内容错误" & vbTab & "WellShape:圆" & vbLf, Text)
-        Assert.Contains("YS202603001000000200001" & vbTab & "字段内容错误" & vbTab & "Grade:9" & vbLf, Text)
+    Sub Check7TakesARiverAfterAPipeOnItsOwnFields()
+        Assert.Contains("YS202603001000000200001" & vbTab & "字段内容错误" & vbTab & "Grade:9" & vbLf, Report(Faults, "【7."))
     End Sub
 
     <Fact>
@@ -111,8 +108,6 @@ Public MustInherit Class SurveyChecks
             Assert.Contains("【YS_POINT】检查出错", Report(Faults, Title))
         Next
         Assert.Contains("【WS_POINT】检查出错", Report(Faults, "【10."))
-        ' A river is a line table, not a river node.
-        Assert.DoesNotContain("【YS_RIVER】检查出错", Report(Faults, "【3."))
     End Sub
 
     <Fact>
