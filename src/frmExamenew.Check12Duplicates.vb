@@ -317,17 +317,4 @@ Partial Public Class frmExamenew
         Return True
     End Function
 
-    ''' <summary>
-    ''' The dialog result is not checked. After a cancel, the text box gets whatever FileName
-    ''' already holds.
-    ''' </summary>
-    Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
-        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
-        TextBoxFile.Text = OpenFileDialog1.FileName
-        ReturnFileExtrName(TextBoxFile.Text)
-        ' Checking is enabled only when tables are listed and Dir finds the chosen file; Dir
-        ' returns "" when the file is absent.
-        ButtonExame.Enabled = IIf((ListBoxSelect.Items.Count > 0) And (Dir(TextBoxFile.Text) <> ""), True, False)
-    End Sub
-
 End Class

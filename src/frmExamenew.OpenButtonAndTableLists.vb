@@ -1,6 +1,18 @@
 Partial Public Class frmExamenew
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Cancelling the dialog keeps the path that was chosen before.
+    ''' </summary>
+    Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+        TextBoxFile.Text = OpenFileDialog1.FileName
+        ReturnFileExtrName(TextBoxFile.Text)
+        ' Checking is enabled only when tables are listed and Dir finds the chosen file; Dir
+        ' returns "" when the file is absent.
+        ButtonExame.Enabled = IIf((ListBoxSelect.Items.Count > 0) And (Dir(TextBoxFile.Text) <> ""), True, False)
+    End Sub
+
     Private Sub ListBoxSelect_DoubleClick(sender As Object, e As EventArgs) Handles ListBoxSelect.DoubleClick
         ListBoxSelect.Items.Remove(ListBoxSelect.SelectedItem)
         ' The run button is enabled only when at least one item is chosen and Dir finds the path
