@@ -167,14 +167,14 @@ Module Module1
     ''' </summary>
     Function ReturnFilePathStr(ByVal FileStr As String) As String
         Dim Str1 As String
-        Dim LoverStr As String
-        Dim SubStr As Integer
+        Dim SeparatorStr As String
+        Dim CharPos As Integer
         Str1 = FileStr '获得文件名
-        LoverStr = IO.Path.DirectorySeparatorChar
+        SeparatorStr = IO.Path.DirectorySeparatorChar
         Do
-            SubStr = InStr(Str1, LoverStr)
-            If SubStr = 0 Then Exit Do '找不到路径分隔符
-            Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
+            CharPos = InStr(Str1, SeparatorStr)
+            If CharPos = 0 Then Exit Do '找不到路径分隔符
+            Str1 = Mid(Str1, CharPos + 1) '截取形如：f.dbf
         Loop
         Return Mid(FileStr, 1, Len(FileStr) - Len(Str1))  '输出文件的完整路径
     End Function
@@ -185,18 +185,18 @@ Module Module1
     ''' </summary>
     Function ReturnFileName(ByVal FileStr As String) As String
         Dim Str1 As String
-        Dim LoverStr As String
-        Dim SubStr As Integer
+        Dim SeparatorStr As String
+        Dim CharPos As Integer
         Str1 = FileStr '获得文件名
-        LoverStr = IO.Path.DirectorySeparatorChar
+        SeparatorStr = IO.Path.DirectorySeparatorChar
         Do
-            SubStr = InStr(Str1, LoverStr)
-            If SubStr = 0 Then Exit Do '找不到路径分隔符
-            Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
+            CharPos = InStr(Str1, SeparatorStr)
+            If CharPos = 0 Then Exit Do '找不到路径分隔符
+            Str1 = Mid(Str1, CharPos + 1) '截取形如：f.dbf
         Loop
-        SubStr = InStr(Str1, ".")
-        If SubStr = 0 Then Return Str1
-        Return Mid(Str1, 1, SubStr - 1)   '输出文件名
+        CharPos = InStr(Str1, ".")
+        If CharPos = 0 Then Return Str1
+        Return Mid(Str1, 1, CharPos - 1)   '输出文件名
     End Function
     ''' <summary>
     ''' Returns everything after the first dot of the last segment, so "C:\data\f.v2.dbf" gives
@@ -204,17 +204,17 @@ Module Module1
     ''' </summary>
     Function ReturnFileExtrName(ByVal FileStr As String) As String
         Dim Str1 As String
-        Dim LoverStr As String
-        Dim SubStr As Integer
+        Dim SeparatorStr As String
+        Dim CharPos As Integer
         Str1 = FileStr '获得文件名
-        LoverStr = IO.Path.DirectorySeparatorChar
+        SeparatorStr = IO.Path.DirectorySeparatorChar
         Do
-            SubStr = InStr(Str1, LoverStr)
-            If SubStr = 0 Then Exit Do '找不到路径分隔符
-            Str1 = Mid(Str1, SubStr + 1) '截取形如：f.dbf
+            CharPos = InStr(Str1, SeparatorStr)
+            If CharPos = 0 Then Exit Do '找不到路径分隔符
+            Str1 = Mid(Str1, CharPos + 1) '截取形如：f.dbf
         Loop
-        SubStr = InStr(Str1, ".")
-        Return Mid(Str1, SubStr + 1)   '输出文件名的扩展名
+        CharPos = InStr(Str1, ".")
+        Return Mid(Str1, CharPos + 1)   '输出文件名的扩展名
     End Function
 
     Function UpdateSysPipeMess(ByVal FileNameStr As String) As Boolean
