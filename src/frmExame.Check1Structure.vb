@@ -1,6 +1,3 @@
-Imports Microsoft.VisualBasic.Interaction
-Imports System.IO.File
-Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Partial Public Class frmExame
     Inherits System.Windows.Forms.Form
@@ -11,7 +8,7 @@ Partial Public Class frmExame
         ' and writes the findings to a text report next to the database. It returns False only
         ' when neither OLE DB provider can open the file.
         Dim Adpt As OleDbDataAdapter
-        Dim Dtable_ As DataTable
+        Dim Dtable As DataTable
         Dim x As Integer
         Dim i As Integer
         Dim TableNameStr As String
@@ -27,15 +24,12 @@ Partial Public Class frmExame
         Dim BaseName As String
         Dim FilePathStr As String
         Dim WrongCount As Long
-        Dim CheckName As String
-        Dim ColumnCount2 As Integer
+        Dim ValidColumnCount As Integer
         '有效字段计数
-        Dim ColumnCount3 As Integer
+        Dim InvalidColumnCount As Integer
         '无效字段计数，按理应该等于0
         Dim OtherTableNameStr As String
         '多余的表名称
-        Dim SuperfluousTable As String
-        Dim RedundStr As String
         ExameTimeStr = ""
         BaseName = ReturnFileName(NewFileStr)
         FilePathStr = ReturnFilePathStr(NewFileStr)
@@ -109,8 +103,8 @@ Partial Public Class frmExame
             ' added after the loop, so the summary's error total can exceed the number of faulty
             ' fields by one.
             WrongCount = 0
-            ColumnCount2 = 0
-            ColumnCount3 = 0
+            ValidColumnCount = 0
+            InvalidColumnCount = 0
             ' The table name is upper-cased so that it matches the Case labels below, whatever
             ' case the list item uses.
             TableNameStr = UCase(ListBoxSelect.Items(x))
@@ -121,7 +115,7 @@ Partial Public Class frmExame
             ' The name is bracket-quoted for Jet SQL, and any "]" inside it is doubled. This lets
             ' names with spaces or brackets still form a valid identifier.
             Adpt = New OleDbDataAdapter("Select * From [" & TableNameStr.Replace("]", "]]") & "]", Conn)
-            Dtable_ = New DataTable
+            Dtable = New DataTable
             ' AddWithKey must be set before Fill. It makes the adapter read the table schema, so
             ' DataColumn.MaxLength holds the text field width. Without it MaxLength stays -1 for
             ' every column, and every width rule below would report an error even on a correct
@@ -130,7 +124,7 @@ Partial Public Class frmExame
             ' Fill loads every row of the table, not only its schema. The time spent grows with
             ' table size, although only the columns are examined.
             Try
-                Adpt.Fill(Dtable_)
+                Adpt.Fill(Dtable)
             Catch
                 Call PrintExameError(TableNameStr, Nothing)
                 Continue For
@@ -138,10 +132,7 @@ Partial Public Class frmExame
             ' This counts every column, including LJM and non-standard fields. It is the figure
             ' shown in the per-table summary, not the valid-field count compared against the
             ' standard.
-            ColumnCount = Dtable_.Columns.Count
-            RedundStr = ""
-            SuperfluousTable = ""
-            CheckName = ""
+            ColumnCount = Dtable.Columns.Count
             Print(1, "----------------------------------------------------------------------" & vbCrLf)
             Print(1, "检查数据库表【" & TableNameStr & "】" & vbCrLf)
             '检查查询到的数据库有哪些表名不在标准库中，添加到其他数据库中
@@ -154,15 +145,15 @@ Partial Public Class frmExame
                     For i = 0 To ColumnCount - 1
                         ' The field name is upper-cased so that the Case labels match however the
                         ' name was typed in the database.
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
                         ' This is the name of the .NET type the provider mapped the field to. A
                         ' Jet Text field gives String, Long Integer gives Int32, Double gives
                         ' Double and Date/Time gives DateTime. The comparisons below use these
                         ' upper-cased names.
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
                         ' MaxLength is -1 for non-text columns. It is only used inside the
                         ' text-type branches, so that value never reaches a width comparison.
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "PRJ_NO", "PRJ_NAME", "LNO", "S_POINT", "E_POINT", _
                                  "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "CODE", _
@@ -233,7 +224,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 '检查文本类型结束
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "GRADE", "PRESSURE_TYPE", "INVERT_SILPHON", "SERVICELIFE", _
                                  "PLAN", "PIPE_TYPE", "LJM"
                                 '检查类型和宽度
@@ -245,7 +236,7 @@ Partial Public Class frmExame
                                 ' left out of the valid-field count. A table gives the same count
                                 ' with or without LJM, so a missing LJM is never reported.
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "S_DEEP", "IN_ELEV", "E_DEEP", "OUT_ELEV", "PIPELENGTH"
                                 '检查类型和宽度
@@ -253,16 +244,16 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "SDATE", "UPDATETIME", "MDATE"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "DATETIME" Then
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -272,19 +263,19 @@ Partial Public Class frmExame
                     ' missing standard field lowers the count. A non-standard field goes to Case
                     ' Else and does not raise it. If this number or the lists change, keep the two
                     ' in step.
-                    If ColumnCount2 <> 39 Then
+                    If ValidColumnCount <> 39 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为39" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为39" & vbCrLf)
                     End If
                 ' This shares most names with the pipe layout. It adds CONDUIT_STYLE1,
                 ' CONDUIT_STYLE2, SHAPE_XYDATA, CONDUIT_TYPE and SHAPE_DATA1 to SHAPE_DATA4. It
                 ' drops PSIZE, PRESSURE_TYPE, INVERT_SILPHON and PIPE_TYPE.
                 Case "HS_CONDUIT", "YS_CONDUIT", "WS_CONDUIT", "PS_CONDUIT"
                     For i = 0 To ColumnCount - 1
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "PRJ_NO", "PRJ_NAME", "LNO", "S_POINT", "E_POINT", _
                                  "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "CONDUIT_STYLE1", "CONDUIT_STYLE2", _
@@ -347,7 +338,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 '检查文本类型结束
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "GRADE", "SERVICELIFE", "SHAPE_XYDATA", "PLAN", "CONDUIT_TYPE", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
@@ -355,7 +346,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "S_DEEP", "IN_ELEV", "E_DEEP", "OUT_ELEV", _
                                  "SHAPE_DATA1", "SHAPE_DATA2", "SHAPE_DATA3", "SHAPE_DATA4", "PIPELENGTH"
@@ -364,16 +355,16 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "SDATE", "UPDATETIME", "MDATE"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "DATETIME" Then
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -381,19 +372,19 @@ Partial Public Class frmExame
                     ' The expected value comes from the name lists of this layout. There are 26
                     ' text, 5 long (LJM excluded), 9 double and 3 date fields: 26 + 5 + 9 + 3 =
                     ' 43.
-                    If ColumnCount2 <> 43 Then
+                    If ValidColumnCount <> 43 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为43" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为43" & vbCrLf)
                     End If
                 ' These names are known to the standard but have no body. They pass with zero
                 ' errors and do not appear in the list of extra tables.
                 Case "HS_RIVER", "YS_RIVER", "WS_RIVER", "PS_RIVER"
                 Case "HS_MANHOLE", "YS_MANHOLE", "WS_MANHOLE", "PS_MANHOLE"
                     For i = 0 To ColumnCount - 1
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", _
                                  "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OFFSET", _
@@ -452,7 +443,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 '检查文本类型结束
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "WELLPIPES", "POINTPOSITION", "MANHOLE_TYPE", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
@@ -460,7 +451,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "X", "Y", "HIGH", "WELLDEEP", _
                                  "ROTATION", "WATERDEEP", "MUDDEEP"
@@ -469,7 +460,7 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                                 '检查双精度型结束
                             Case "SDATE", "UPDATETIME", "MDATE"
                                 '检查类型和宽度
@@ -477,10 +468,10 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                                 '检查日期型结束
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -488,16 +479,16 @@ Partial Public Class frmExame
                     ' The expected value comes from the name lists of this layout. There are 24
                     ' text, 3 long (LJM excluded), 7 double and 3 date fields: 24 + 3 + 7 + 3 =
                     ' 37.
-                    If ColumnCount2 <> 37 Then
+                    If ValidColumnCount <> 37 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为37" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为37" & vbCrLf)
                     End If
                 Case "HS_COMB", "YS_COMB", "WS_COMB", "PS_COMB"
                     For i = 0 To ColumnCount - 1
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", _
                                  "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OFFSET", _
@@ -556,7 +547,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 '检查文本类型结束
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "INLET_TYPE", "WELLPIPES", "POINTPOSITION", "COMB_TYPE", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
@@ -564,7 +555,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "X", "Y", "HIGH", "WELLDEEP", "ROTATION"
                                 '检查类型和宽度
@@ -572,7 +563,7 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                                 '检查双精度型结束
                             Case "SDATE", "UPDATETIME", "MDATE"
                                 '检查类型和宽度
@@ -580,10 +571,10 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                                 '检查日期型结束
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -591,16 +582,16 @@ Partial Public Class frmExame
                     ' The expected value comes from the named entries in the lists of this layout.
                     ' There are 24 text, 4 long (LJM excluded), 5 double and 3 date fields: 24 + 4
                     ' + 5 + 3 = 36.
-                    If ColumnCount2 <> 36 Then
+                    If ValidColumnCount <> 36 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为36" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为36" & vbCrLf)
                     End If
                 Case "HS_OUTFALL", "YS_OUTFALL", "WS_OUTFALL", "PS_OUTFALL"
                     For i = 0 To ColumnCount - 1
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", _
                                  "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OUTFALLSHAPE", _
@@ -655,7 +646,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 '检查文本类型结束
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "OUTFALLTYPE", "POINTPOSITION", "OUTFALL_TYPE", "FLAP", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
@@ -663,7 +654,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "X", "Y", "HIGH", "BOTTOM_ELEV", _
                                  "ROTATION", "FLAP_DIAMETER", "FLAP_TOPELE", "FLAP_BOTELE"
@@ -672,7 +663,7 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                                 '检查双精度型结束
                             Case "SDATE", "UPDATETIME", "MDATE"
                                 '检查类型和宽度
@@ -680,24 +671,24 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                                 '检查日期型结束
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next i
-                    If ColumnCount2 <> 38 Then
+                    If ValidColumnCount <> 38 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为38" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为38" & vbCrLf)
                     End If
                 Case "HS_POINT", "YS_POINT", "WS_POINT", "PS_POINT"
                     For i = 0 To ColumnCount - 1
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", _
                                  "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OFFSET", _
@@ -747,7 +738,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
                                 '检查文本类型结束
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "WELLPIPES", "POINTPOSITION", "POINT_TYPE", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
@@ -755,7 +746,7 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "X", "Y", "HIGH", "WELLDEEP", _
                                  "ROTATION", "WATERDEEP", "MUDDEEP"
@@ -764,16 +755,16 @@ Partial Public Class frmExame
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "SDATE", "UPDATETIME", "MDATE"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "DATETIME" Then
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -781,10 +772,10 @@ Partial Public Class frmExame
                     ' The expected value comes from the name lists of this layout. There are 20
                     ' text, 3 long (LJM excluded), 7 double and 3 date fields: 20 + 3 + 7 + 3 =
                     ' 33.
-                    If ColumnCount2 <> 33 Then
+                    If ValidColumnCount <> 33 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为33" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为33" & vbCrLf)
                     End If
                 ' This group and the nine that follow have empty bodies. As with the river tables,
                 ' they are accepted without any field check and are not reported as extra tables.
@@ -803,9 +794,9 @@ Partial Public Class frmExame
                 ' fields are SAMPLETIME and REPORTDATE rather than SDATE, UPDATETIME and MDATE.
                 Case "HS_DETECT_ZY", "YS_DETECT_ZY", "WS_DETECT_ZY", "PS_DETECT_ZY"
                     For i = 0 To ColumnCount - 1
-                        ColumnName = Dtable_.Columns(i).ColumnName.ToString.ToUpper
-                        ColumnTypeName = Dtable_.Columns(i).DataType.Name.ToUpper
-                        ColumnWidth = Dtable_.Columns(i).MaxLength.ToString
+                        ColumnName = Dtable.Columns(i).ColumnName.ToUpper
+                        ColumnTypeName = Dtable.Columns(i).DataType.Name.ToUpper
+                        ColumnWidth = Dtable.Columns(i).MaxLength
                         Select Case ColumnName
                             Case "WORKID", "EXP_NO", "S_POINT", "E_POINT", _
                                  "DETECTDEP", "DETECT_PERSON", "DETECT_METHOD", "PIPE_BLOCK", _
@@ -857,7 +848,7 @@ Partial Public Class frmExame
                                 End If
                                 ' DETECT_METHOD has no width rule, so it is checked only for text
                                 ' type before being counted here.
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "DETECT_DIR", "FUNC_CLASS", "STRUCT_CLASS", "LJM"
                                 '检查类型和宽度
                                 If ColumnTypeName <> "INT32" Then
@@ -865,22 +856,22 @@ Partial Public Class frmExame
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If ColumnName <> "LJM" Then
-                                    ColumnCount2 += 1
+                                    ValidColumnCount += 1
                                 End If
                             Case "REPAIR_INDEX", "MAINTAIN_INDEX"
                                 If ColumnTypeName <> "DOUBLE" Then
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case "SAMPLETIME", "REPORTDATE"
                                 If ColumnTypeName <> "DATETIME" Then
                                     WrongCount += 1
                                     Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                ColumnCount2 += 1
+                                ValidColumnCount += 1
                             Case Else
-                                ColumnCount3 += 1
+                                InvalidColumnCount += 1
                                 WrongCount += 1
                                 Print(1, WrongCount.ToString & "、字段：" & ColumnName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -888,10 +879,10 @@ Partial Public Class frmExame
                     ' The expected value comes from the name lists of this layout. There are 14
                     ' text, 3 long (LJM excluded), 2 double and 2 date fields: 14 + 3 + 2 + 2 =
                     ' 21.
-                    If ColumnCount2 <> 21 Then
+                    If ValidColumnCount <> 21 Then
                         WrongCount += 1
                         Print(1, vbCrLf)
-                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ColumnCount2.ToString & "是错误的，标准的有效字段数应为21" & vbCrLf)
+                        Print(1, WrongCount.ToString & ".数据库表<" & TableNameStr & ">有效字段数量为" & ValidColumnCount.ToString & "是错误的，标准的有效字段数应为21" & vbCrLf)
                     End If
                 Case Else
                     ' Names that no Case matches are collected one per line, with no leading line
