@@ -4,12 +4,10 @@ Partial Public Class frmExame
     ''' <param name="NewFileStr">检查文件,包括路径和名称</param>
     Public Function ExamePipePSWSFQ(ByVal NewFileStr As String) As Boolean
 
-        Dim ExameFileStr As String = ""
         Dim ExameFileDir As String = ""
         Dim ExameFileName As String = ""
         Dim RecNumMax As Long = 0
         Dim TableName As String = ""
-        Dim DefaultStr As String = ""
         Dim SewageSystemIDStr As String = ""
         Dim SewageSystemStr As String = ""
         ExameFileName = ReturnFileName(NewFileStr) '提取文件名称函数，不含后缀名

@@ -4,8 +4,8 @@ Partial Public Class frmExame
     Public Function ExamePipePSYSFQ(ByVal NewFileStr As String) As Boolean
         Dim FileNameStr As String = ""
         Dim FilePathStr As String = ""
-        Dim TabNameHead As String, TabNameTail As String, RecNumStr As Long = 0, StormNameStr As String = ""
-        Dim IQN As Integer
+        Dim TabNameHead As String, TabNameTail As String, RecNumStr As Long = 0
+        Dim i As Integer
         Dim StormNameTotalStr As String = ""
         Dim StormIDTotalStr As String = ""
         Dim NumberStr As Long = 0
@@ -123,8 +123,8 @@ Partial Public Class frmExame
         Print(1, "======================================================================" + vbCrLf)
 
 
-        For IQN = 0 To ListBoxSelect.Items.Count - 1
-            TabNameStr = ListBoxSelect.Items(IQN).ToString.ToUpper
+        For i = 0 To ListBoxSelect.Items.Count - 1
+            TabNameStr = ListBoxSelect.Items(i).ToString.ToUpper
             ' Mid is 1-based. For "YS_MANHOLE" the head is "YS" and the tail starts at the fourth
             ' character, "MANHOLE", which skips the separator character.
             TabNameTail = Mid(TabNameStr, 4)

@@ -4,15 +4,12 @@ Partial Public Class frmExame
     Public Function ExamePipePSBM(ByVal NewFileStr As String) As Boolean
         Dim GDType, FileNameStr, MdbFilePath As String
         Dim ExameCode As String
-        Dim TimeStart As Long
-        Dim RowIsNotEmpty As Boolean
 
         ''街道代码，总主要排序，检查时候，防止特殊街道的代码录错
         Dim StretCodeStr As String
         GDType = ""
         FileNameStr = ""
         MdbFilePath = ""
-        TimeStart = 0
         ExameCode = ""
         ' The street codes form one comma-separated string that is tested by substring search.
         ' Duplicate entries such as 10002 make no difference to the result.
@@ -120,7 +117,6 @@ Partial Public Class frmExame
             End Try
         End Try
         ''if no error
-        TimeStart = 0
 
         ''创建目录
         '' 检查结果 目录
@@ -152,8 +148,8 @@ Partial Public Class frmExame
         Print(1, "======================================================================" & vbCrLf)
         Print(1, "一、排水管点编码问题" & vbCrLf)
         Print(1, "======================================================================" & vbCrLf)
-        Dim ErrRecCount, i, TabRecCount As Long
-        Dim j, k, K_Count As Integer
+        Dim ErrRecCount As Long
+        Dim j, k As Integer
 
         ''先检查管点
         For j = 0 To ListBoxSelect.Items.Count - 1

@@ -4,11 +4,10 @@ Imports System.Data.OleDb
 Partial Public Class frmExame
     Inherits System.Windows.Forms.Form
 
-#Region "6.检查表【PIPE】中排水字段填写不规范的记录是否存在！"
+#Region "7.检查表【PIPE】中排水字段填写不规范的记录是否存在！"
 
     '检查表【PIPE】中排水字段填写不规范的记录是否存在！'
     Public Function ExamePipePSFieldTxt(ByVal NewFileStr As String) As Boolean
-        Dim MDBFileNameStr As String = ""
         Dim FileNameStr As String = ""
         Dim FilePathStr As String = ""
         Dim RecNumMax As Long = 0

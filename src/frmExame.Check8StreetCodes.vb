@@ -9,23 +9,18 @@ Partial Public Class frmExame
     ''' table is noted in the report and still ends in True.
     ''' </summary>
     Public Function ExamePipePSJDDM(ByVal NewFileStr As String) As Boolean
-        Dim DBBM As String = ""
-        Dim SHIJIANBIANMA As String = ""
-        Dim BASEN As String = ""
+        Dim FileNameStr As String = ""
+        Dim FilePathStr As String = ""
         Dim RECNUMMAX As Long = 0
         Dim TableKindStr As String
-        Dim JiaoYanStr As String = ""
-        Dim ValueStr As String = ""
 
         Dim JDDM As Long = 0
-        Dim HesuanJDDMStr As String = ""
-        Dim JDDMValueStr As String = ""
         Dim JDDMAllStr As String = ""
 
         ' The report timestamp uses full-width colons because an ASCII colon is not allowed in a
         ' Windows file name.
-        SHIJIANBIANMA = ReturnFileName(NewFileStr)
-        BASEN = ReturnFilePathStr(NewFileStr)
+        FileNameStr = ReturnFileName(NewFileStr)
+        FilePathStr = ReturnFilePathStr(NewFileStr)
 
         '检查时间
         ExameTimeStr = DateStr & " " & Now.Hour.ToString & "：" & Now.Minute.ToString & "：" & Now.Second.ToString
@@ -94,16 +89,16 @@ Partial Public Class frmExame
             ' MkDir raises an error if the folder exists, so each Catch retries from the next
             ' level down. When 检查结果 already exists, the second block creates the batch and date
             ' folders.
-            MkDir(BASEN & "检查结果\")
-            MkDir(BASEN & "检查结果\" & SHIJIANBIANMA & "\")
-            MkDir(BASEN & "检查结果\" & SHIJIANBIANMA & "\" & DateStr & "\")
+            MkDir(FilePathStr & "检查结果\")
+            MkDir(FilePathStr & "检查结果\" & FileNameStr & "\")
+            MkDir(FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\")
         Catch
             Try
-                MkDir(BASEN & "检查结果\" & SHIJIANBIANMA & "\")
-                MkDir(BASEN & "检查结果\" & SHIJIANBIANMA & "\" & DateStr & "\")
+                MkDir(FilePathStr & "检查结果\" & FileNameStr & "\")
+                MkDir(FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\")
             Catch
                 Try
-                    MkDir(BASEN & "检查结果\" & SHIJIANBIANMA & "\" & DateStr & "\")
+                    MkDir(FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\")
                 Catch
 
                 End Try
@@ -112,7 +107,7 @@ Partial Public Class frmExame
 
         '写入错误记录
         '检查结果
-        WrongFileNameStr = BASEN & "检查结果\" & SHIJIANBIANMA & "\" & DateStr & "\【8.检查街道行政区划代码-" & ExameTimeStr & "】" & ".TXT"
+        WrongFileNameStr = FilePathStr & "检查结果\" & FileNameStr & "\" & DateStr & "\【8.检查街道行政区划代码-" & ExameTimeStr & "】" & ".TXT"
         '检查时间
         FileOpen(1, WrongFileNameStr, OpenMode.Output, OpenAccess.Write)
         Print(1, "检查时间：" & Now.ToString & vbCrLf)

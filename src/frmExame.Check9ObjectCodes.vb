@@ -1,5 +1,3 @@
-Imports System.Drawing.Imaging
-Imports System.Drawing.Bitmap
 Imports System.Data.OleDb
 
 Partial Public Class frmExame
@@ -11,17 +9,10 @@ Partial Public Class frmExame
     ''' otherwise, even if some tables failed.
     ''' </summary>
     Public Function ExamePipePSDXBM(ByVal NewFileStr As String) As Boolean
-        Dim UnLockFileRstr As String
         Dim FileName As String, DirName As String
-        UnLockFileRstr = ""
         FileName = ""
         DirName = ""
-        Dim RcdSumCount As Long
-        Dim WrongFileNameARRAYStr As String
-        RcdSumCount = 0
-        Dim myTabNameStr, LayerCodeStr As String
-        Dim TmpCodeAry() As String
-        Dim CheckResultStr As String
+        Dim LayerCodeStr As String
 
         FileName = ReturnFileName(NewFileStr)
         DirName = ReturnFilePathStr(NewFileStr)
