@@ -74,8 +74,7 @@ Partial Public Class frmExame
             Try
                 objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                 objRd = objCmd.ExecuteReader
-                Dim Tmp2Bol As Boolean = objRd.Read
-                If Tmp2Bol = True Then RecNumMax = objRd("RecNumMax")
+                If objRd.Read Then RecNumMax = objRd("RecNumMax")
                 objRd.Close()
             Catch : End Try
 
@@ -173,12 +172,12 @@ Partial Public Class frmExame
                                 ' OleDb binds "?" markers by position, not by name. The order of
                                 ' the two AddWithValue calls must therefore match the order of the
                                 ' markers.
-                                Dim Conn3 As OleDbDataAdapter = New OleDbDataAdapter("Select * From " & TabNameStr & " Where Mid(Lno,1,18)=? And Mid(Lno,1,13)+Mid(Lno,19,5)=?", Conn)
-                                Conn3.SelectCommand.Parameters.AddWithValue("@p1", SDH)
-                                Conn3.SelectCommand.Parameters.AddWithValue("@p2", BDH)
+                                Dim Adpt3 As OleDbDataAdapter = New OleDbDataAdapter("Select * From " & TabNameStr & " Where Mid(Lno,1,18)=? And Mid(Lno,1,13)+Mid(Lno,19,5)=?", Conn)
+                                Adpt3.SelectCommand.Parameters.AddWithValue("@p1", SDH)
+                                Adpt3.SelectCommand.Parameters.AddWithValue("@p2", BDH)
                                 Dim QueryDs3 As DataSet = New DataSet()
                                 Dim RecNum3 As Long = 0
-                                Conn3.Fill(QueryDs3)
+                                Adpt3.Fill(QueryDs3)
                                 RecNum3 = QueryDs3.Tables(0).Rows.Count()
                                 If RecNum3 > 0 Then
                                     WrongNum += 1
@@ -224,20 +223,20 @@ Partial Public Class frmExame
 
                             ' Both markers receive the same end code, so rows are matched whether
                             ' that code sits in the first or the second end position.
-                            Dim Conn3 As OleDbDataAdapter = New OleDbDataAdapter("Select * From " & TabNameStr & " Where Mid(Lno,1,18)=? Or Mid(Lno,1,13)+Mid(Lno,19,5)=?", Conn)
-                            Conn3.SelectCommand.Parameters.AddWithValue("@p1", BDH)
-                            Conn3.SelectCommand.Parameters.AddWithValue("@p2", BDH)
+                            Dim Adpt3 As OleDbDataAdapter = New OleDbDataAdapter("Select * From " & TabNameStr & " Where Mid(Lno,1,18)=? Or Mid(Lno,1,13)+Mid(Lno,19,5)=?", Conn)
+                            Adpt3.SelectCommand.Parameters.AddWithValue("@p1", BDH)
+                            Adpt3.SelectCommand.Parameters.AddWithValue("@p2", BDH)
                             Dim QueryDs3 As DataSet = New DataSet()
                             Dim RecNum3 As Long = 0
-                            Conn3.Fill(QueryDs3)
+                            Adpt3.Fill(QueryDs3)
                             RecNum3 = QueryDs3.Tables(0).Rows.Count()
 
-                            Dim Conn4 As OleDbDataAdapter = New OleDbDataAdapter("Select * From " & TabNameStr & " Where Mid(Lno,1,18)=? Or Mid(Lno,1,13)+Mid(Lno,19,5)=?", Conn)
-                            Conn4.SelectCommand.Parameters.AddWithValue("@p1", SDH)
-                            Conn4.SelectCommand.Parameters.AddWithValue("@p2", SDH)
+                            Dim Adpt4 As OleDbDataAdapter = New OleDbDataAdapter("Select * From " & TabNameStr & " Where Mid(Lno,1,18)=? Or Mid(Lno,1,13)+Mid(Lno,19,5)=?", Conn)
+                            Adpt4.SelectCommand.Parameters.AddWithValue("@p1", SDH)
+                            Adpt4.SelectCommand.Parameters.AddWithValue("@p2", SDH)
                             Dim QueryDs4 As DataSet = New DataSet()
                             Dim RecNum4 As Long = 0
-                            Conn4.Fill(QueryDs4)
+                            Adpt4.Fill(QueryDs4)
                             RecNum4 = QueryDs4.Tables(0).Rows.Count()
 
                             ' Each count includes this row itself. A value of 1 for both ends

@@ -2,14 +2,13 @@ Imports System.Data.OleDb
 Partial Public Class frmExame
     Inherits Form
 
-    '1.2.1
     Public Function ExamePipePSZDNull(ByVal NewFileStr As String) As Boolean
         ' Scans every table listed in ListBoxSelect for rows whose required fields are NULL or
         ' empty. The rows found go to a new text report under FilePathStr\检查结果\FileName\DateStr\.
         ' Returns False only when neither Jet nor ACE can open NewFileStr, otherwise True. Conn,
         ' objCmd, objRd, BDH, ExameTimeStr, WrongFileNameStr and DateStr are not local, so they
         ' keep their last values after the call. WrongFileNameStr then holds the report path.
-        Dim Cioc As Boolean
+        Dim IsNewPipe As Boolean
         Dim FileName As String = ""
         Dim FilePathStr As String = ""
         Dim TabName As String = ""
@@ -18,10 +17,10 @@ Partial Public Class frmExame
         Dim TabNameStr As String = ""
         Dim JLS As Long = 0
         Dim ExaRecordSum As Long = 0
-        ' Cioc is False only when the data-type combo reads exactly 存量排水管道. Any other text,
+        ' IsNewPipe is False only when the data-type combo reads exactly 存量排水管道. Any other text,
         ' including an empty one, makes it True and turns on the extra field checks inside each
-        ' "If Cioc" block.
-        Cioc = IIf(ComboDataType.Text = "存量排水管道", False, True) '根据需求区分是否为存量管道
+        ' "If IsNewPipe" block.
+        IsNewPipe = IIf(ComboDataType.Text = "存量排水管道", False, True) '根据需求区分是否为存量管道
 
 
         ' FileName names the report folder; FilePathStr is the folder it is created under.
@@ -305,9 +304,9 @@ Partial Public Class frmExame
                                 End If
                             End If
 
-                            ' These fields are required only when Cioc is True, that is, for any
+                            ' These fields are required only when IsNewPipe is True, that is, for any
                             ' data type other than 存量排水管道.
-                            If Cioc = True Then
+                            If IsNewPipe = True Then
 
                                 If objRd("ServiceLife").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "ServiceLife", ErrTabStr & ",ServiceLife")
@@ -351,7 +350,7 @@ Partial Public Class frmExame
                             ' CONDUIT uses the same Lno key and report wording as PIPE. Its list
                             ' adds Conduit_Style1/2 and Shape_Data1/2 and uses Conduit_Type
                             ' instead of Pipe_Type. It requires EmBed on every row rather than
-                            ' only when Cioc is True. Pressure_Type, Invert_Silphon and PSize are
+                            ' only when IsNewPipe is True. Pressure_Type, Invert_Silphon and PSize are
                             ' not checked.
                             BDH = objRd("Lno")
 
@@ -521,7 +520,7 @@ Partial Public Class frmExame
 
                             ' Unlike the PIPE branch, EmBed is not in this block because it is
                             ' already checked above for every conduit row.
-                            If Cioc = True Then
+                            If IsNewPipe = True Then
 
 
                                 If objRd("ServiceLife").ToString = "" Then
@@ -714,8 +713,8 @@ Partial Public Class frmExame
                             End If
 
                             ' WellPipes and Visibility are required on every manhole row above, so
-                            ' only the remaining fields depend on Cioc here.
-                            If Cioc = True Then
+                            ' only the remaining fields depend on IsNewPipe here.
+                            If IsNewPipe = True Then
 
                                 If objRd("PointPosition").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "PointPosition", ErrTabStr & ",PointPosition")
@@ -745,7 +744,7 @@ Partial Public Class frmExame
                         Case "COMB"
 
                             ' COMB requires Visibility on every row but checks WellPipes only when
-                            ' Cioc is True, the reverse of MANHOLE for WellPipes.
+                            ' IsNewPipe is True, the reverse of MANHOLE for WellPipes.
                             BDH = objRd("Exp_No")
 
                             'Prj_No    工程编码（REQUIRED）
@@ -880,7 +879,7 @@ Partial Public Class frmExame
                                 End If
                             End If
 
-                            If Cioc = True Then
+                            If IsNewPipe = True Then
 
                                 If objRd("WellPipes").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "WellPipes", ErrTabStr & ",WellPipes")
@@ -1064,9 +1063,9 @@ Partial Public Class frmExame
                                 End If
                             End If
 
-                            ' Visibility is checked for outfalls only when Cioc is True, unlike
+                            ' Visibility is checked for outfalls only when IsNewPipe is True, unlike
                             ' MANHOLE and COMB where it is always required.
-                            If Cioc = True Then
+                            If IsNewPipe = True Then
 
                                 If objRd("PointPosition").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "PointPosition", ErrTabStr & ",PointPosition")
@@ -1100,7 +1099,7 @@ Partial Public Class frmExame
                         Case "POINT"
 
                             ' POINT has the shortest always-required list. WellPipes and
-                            ' Visibility are checked only when Cioc is True.
+                            ' Visibility are checked only when IsNewPipe is True.
                             BDH = objRd("Exp_No")
 
                             'Prj_No    工程编码（REQUIRED）
@@ -1205,7 +1204,7 @@ Partial Public Class frmExame
                                 End If
                             End If
 
-                            If Cioc = True Then
+                            If IsNewPipe = True Then
 
                                 If objRd("WellPipes").ToString = "" Then
                                     ErrTabStr = IIf(ErrTabStr = "", "WellPipes", ErrTabStr & ",WellPipes")

@@ -18,8 +18,8 @@ Partial Public Class frmExame
         Dim PEDD As Double = 0
         Dim PSDD As Double = 0
         Dim PED0 As Double = 0
-        Dim PEHigh0 As Double = 0
         Dim PSHigh0 As Double = 0
+        Dim PEHigh0 As Double = 0
 
         TabNameStr = ""
         FileNaneStr = ReturnFileName(NewFileStr)
@@ -139,14 +139,14 @@ Partial Public Class frmExame
                             If objRdCoord.Read Then
 
                                 Try
-                                    PEHigh0 = objRdCoord("High")
+                                    PSHigh0 = objRdCoord("High")
                                 Catch
-                                    PEHigh0 = 0
+                                    PSHigh0 = 0
                                 End Try
                                 ' Ground height must equal depth plus invert elevation within
                                 ' 0.01. For example, High 12.50, S_Deep 1.20 and In_Elev 11.30
                                 ' pass, but In_Elev 11.28 is flagged.
-                                If Abs(PEHigh0 - PSDEPTH - PSDD) >= 0.01 Then WrongStr = "起点的埋深、标高和地面坐标计算有误"
+                                If Abs(PSHigh0 - PSDEPTH - PSDD) >= 0.01 Then WrongStr = "起点的埋深、标高和地面坐标计算有误"
                             Else
                                 WrongStr = "起点无坐标记录"
                             End If
@@ -165,13 +165,13 @@ Partial Public Class frmExame
                             If objRdCoord.Read Then
 
                                 Try
-                                    PSHigh0 = objRdCoord("High")
+                                    PEHigh0 = objRdCoord("High")
                                 Catch
-                                    PSHigh0 = 0
+                                    PEHigh0 = 0
                                 End Try
                                 ' End-point messages are appended to any start-point message,
                                 ' separated by a comma.
-                                If Abs(PSHigh0 - PED0 - PEDD) >= 0.01 Then WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点的埋深、标高和地面坐标计算有误"
+                                If Abs(PEHigh0 - PED0 - PEDD) >= 0.01 Then WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点的埋深、标高和地面坐标计算有误"
                             Else
                                 WrongStr = (IIf(WrongStr = "", "", WrongStr & ",")) & "终点无坐标记录"
                             End If
