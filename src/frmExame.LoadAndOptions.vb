@@ -262,9 +262,9 @@ Partial Public Class frmExame
             AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCD", ComboBoxGDCD.Enabled)
             ' The combo text is saved as typed. A value outside the offered list is saved
             ' unchanged.
-            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDNLTXT", ComboBoxGDNL.Text.ToString)
-            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCCTXT", ComboBoxGDCC.Text.ToString)
-            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCDTXT", ComboBoxGDCD.Text.ToString)
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDNLTXT", ComboBoxGDNL.Text)
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCCTXT", ComboBoxGDCC.Text)
+            AddNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCDTXT", ComboBoxGDCD.Text)
             SaveExameMenuMess = True
         Catch
             SaveExameMenuMess = False

@@ -53,11 +53,11 @@ Partial Public Class frmExame
             MessTxt = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDNLTXT")
             ' With no saved value the thresholds default to 0.3, 50 and 1.0 for GDNL, GDCC and
             ' GDCD.
-            ComboBoxGDNL.Text = IIf(MessTxt = "", "0.3", MessTxt.ToString)
+            ComboBoxGDNL.Text = IIf(MessTxt = "", "0.3", MessTxt)
             MessTxt = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCCTXT")
-            ComboBoxGDCC.Text = IIf(MessTxt = "", "50", MessTxt.ToString)
+            ComboBoxGDCC.Text = IIf(MessTxt = "", "50", MessTxt)
             MessTxt = ReadNewRegedit("HKEY_CURRENT_USER", "Software\Classes\Tencent\DefaultIcon\PipePS\PipeExameMess", "ComboBoxGDCDTXT")
-            ComboBoxGDCD.Text = IIf(MessTxt = "", "1.0", MessTxt.ToString)
+            ComboBoxGDCD.Text = IIf(MessTxt = "", "1.0", MessTxt)
 
             Return True
         Catch ex As Exception
@@ -73,8 +73,6 @@ Partial Public Class frmExame
         ' Assigning Text raises TextChanged, which reloads the table lists. That runs before the
         ' enable check below reads ListBoxSelect.
         TextBoxFile.Text = OpenFileDialog1.FileName
-        Dim FileExName As String
-        FileExName = ReturnFileExtrName(TextBoxFile.Text)
 
         ' The button is enabled only when at least one table is listed, the file exists, and at
         ' least one of Check1 to Check12 is ticked. CheckAll on its own does not count.

@@ -37,23 +37,8 @@ Partial Public Class frmExame
 
         ' The parts are not zero-padded, so a month of 3 gives "3", not "03". The time uses
         ' full-width colons.
-        Dim DateNow As String() = New String(4) {}
-
-        DateNow(0) = Now.Year.ToString
-        DateNow(1) = "-"
-        DateNow(2) = Now.Month.ToString
-        DateNow(3) = "-"
-        DateNow(4) = Now.Day.ToString
-        DateStr = String.Concat(DateNow).ToString
-        DateNow = New String(6) {}
-        DateNow(0) = DateStr
-        DateNow(1) = " "
-        DateNow(2) = Now.Hour.ToString
-        DateNow(3) = "："
-        DateNow(4) = Now.Minute.ToString
-        DateNow(5) = "："
-        DateNow(6) = Now.Second.ToString
-        ExameTimeStr = String.Concat(DateNow)
+        DateStr = Now.Year.ToString & "-" & Now.Month.ToString & "-" & Now.Day.ToString
+        ExameTimeStr = DateStr & " " & Now.Hour.ToString & "：" & Now.Minute.ToString & "：" & Now.Second.ToString
 
         ' Only the depth and length checks get the 坐标 table prepared.
         If Check4.Checked Or Check5.Checked Then
@@ -79,19 +64,18 @@ Partial Public Class frmExame
             End Try
 
             Dim Command As OleDb.OleDbCommand
-            Dim RecordCount As Integer
             Try
                 ' SELECT INTO copies the 管点记录 layout from the standard database, and the Delete
                 ' then empties it. Single quotes in the path are doubled to keep the SQL literal
                 ' intact.
                 Command = New OleDb.OleDbCommand("Select * Into 坐标 From 管点记录 In '" + Replace(ExameDatabaseStr, "'", "''") + "'", Conn)
-                RecordCount = Command.ExecuteNonQuery
+                Command.ExecuteNonQuery()
                 Command = New OleDb.OleDbCommand("Delete * From 坐标", Conn)
-                RecordCount = Command.ExecuteNonQuery
+                Command.ExecuteNonQuery()
             Catch
                 ' If 坐标 already exists, SELECT INTO fails, so the existing table is only emptied.
                 Command = New OleDb.OleDbCommand("Delete * From 坐标", Conn)
-                RecordCount = Command.ExecuteNonQuery
+                Command.ExecuteNonQuery()
             End Try
 
             Dim i As Integer = 0
@@ -120,7 +104,7 @@ Partial Public Class frmExame
                 ' no coordinate record.
                 Try
                     Command = New OleDb.OleDbCommand("Insert INTO 坐标(Exp_No,X,Y,High) Select Exp_No,X,Y,High From " + TableName, Conn)
-                    RecordCount = Command.ExecuteNonQuery
+                    Command.ExecuteNonQuery()
                 Catch
                 End Try
             Next
@@ -163,11 +147,10 @@ Partial Public Class frmExame
             End Try
 
             Dim Command As OleDb.OleDbCommand
-            Dim RecordCount As Integer
             ' A failed drop is ignored, for example when the table is already gone.
             Try
                 Command = New OleDb.OleDbCommand("Drop Table 坐标", Conn)
-                RecordCount = Command.ExecuteNonQuery
+                Command.ExecuteNonQuery()
             Catch
             End Try
             Conn.Close()
