@@ -1,5 +1,4 @@
 Imports System.Data.Oledb
-Imports System.Data.SqlClient
 Partial Public Class frmExamenew
     Inherits System.Windows.Forms.Form
 
@@ -14,7 +13,6 @@ Partial Public Class frmExamenew
         Dim BaseFileName As String = ""
         Dim BaseFilePathStr As String = "" ' 当前数据库文件的目录
 
-        Dim TableCount As Long
         Dim TableName1 As String = ""
         Dim WrongTableStr As String = ""
 
@@ -24,13 +22,13 @@ Partial Public Class frmExamenew
 
         Dim da As System.Data.OleDb.OleDbDataAdapter
         Dim dt As System.Data.DataTable
-        Dim FieldNum, Fteilwidth As Integer
+        Dim TableNum, FieldWidth As Integer
         Dim FieldName, FieldType As String
-        Dim EmptyFieldCount, validFiledCount As Integer
+        Dim InvalidFieldCount, ValidFieldCount As Integer
 
         WrongFieldCount = 0
-        EmptyFieldCount = 0
-        validFiledCount = 0
+        InvalidFieldCount = 0
+        ValidFieldCount = 0
         ExameTimeStr = ""
         ' The report folder and report file names are built from these two values. The path is
         ' joined directly to "检查结果\", so BaseFilePathStr has to end with a path separator.
@@ -62,7 +60,6 @@ Partial Public Class frmExamenew
                 Exit Function
             End Try
         End Try
-        TableCount = 0
 
         ' MkDir raises an error when the folder already exists, so each nested Try starts one
         ' level deeper. On a first run all three levels are created. On a later run the same day
@@ -100,16 +97,15 @@ Partial Public Class frmExamenew
         ' This collects, one name per line, the selected tables that no Case below recognises. It
         ' is printed once at the end of the report.
         WrongTableStr = ""
-        For FieldNum = 0 To ListBoxSelect.Items.Count - 1 ' 开始检查各表
+        For TableNum = 0 To ListBoxSelect.Items.Count - 1 ' 开始检查各表
             ' All counters are reset for each table, so error numbering in the report starts again
             ' at 1 for every table.
-            TableCount = 0
             WrongFieldCount = 0 ' 表错误字段数
-            validFiledCount = 0 ' 表有效字段数
-            EmptyFieldCount = 0 ' 表无效字段数
+            ValidFieldCount = 0 ' 表有效字段数
+            InvalidFieldCount = 0 ' 表无效字段数
             ' The table name is upper-cased so that the Select Case below, which lists only
             ' upper-case names, matches regardless of how the table name is cased in the database.
-            TableName1 = UCase(ListBoxSelect.Items(FieldNum))
+            TableName1 = UCase(ListBoxSelect.Items(TableNum))
             ' DoEvents lets the status label repaint and keeps the form responsive while a large
             ' table is being filled.
             Application.DoEvents()
@@ -137,7 +133,7 @@ Partial Public Class frmExamenew
             AllFieldCount = dt.Columns.Count
             FieldName = ""
             FieldType = ""
-            Fteilwidth = 0
+            FieldWidth = 0
             Print(1, "----------------------------------------------------------------------" & vbCrLf)
             Print(1, "检查数据库表【" + TableName1 & "】" & vbCrLf)
 
@@ -152,67 +148,67 @@ Partial Public Class frmExamenew
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
                         ' Column names are upper-cased so the name lists match regardless of how
                         ' the field was cased in Access.
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         ' DataType.Name comes from the .NET type that Access maps the field to:
                         ' Text and Memo become String, Long Integer becomes Int32, Double becomes
                         ' Double, and Date/Time becomes DateTime.
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
                         ' For non-text columns MaxLength is -1. Widths are only compared inside
                         ' the String branch, so that value is never reported.
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             ' Each name in this list matches at most one width rule below, so a
                             ' text field adds at most one width error. For example, ADDRESS with
                             ' width 60 is written as "n、字段：ADDRESS,宽度60是错误的，标准值为80".
                             Case "PRJ_NO", "PRJ_NAME", "LNO", "S_POINT", "E_POINT", "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "CODE", "MATERIAL", "SHAPETYPE", "PSIZE", "FLOWDIR", "EMBED", "INTERFACE", "ADDRESS", "DATASOURCE", "SUNIT", "STATUS", "ENAME", "DESIGN_DEPT", "CONSTER_DEPT", "BELONG", "OPERATOR", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "FLOWDIR" Or FieldName = "DATASOURCE" Or FieldName = "STATUS") And Fteilwidth <> 1 Then ' 字段宽度错误
+                                    If (FieldName = "FLOWDIR" Or FieldName = "DATASOURCE" Or FieldName = "STATUS") And FieldWidth <> 1 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为1" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为1" & vbCrLf)
                                     End If
-                                    If FieldName = "TYPE" And Fteilwidth <> 4 Then ' 字段宽度错误
+                                    If FieldName = "TYPE" And FieldWidth <> 4 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为4" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为4" & vbCrLf)
                                     End If
-                                    If FieldName = "CODE" And Fteilwidth <> 6 Then ' 字段宽度错误
+                                    If FieldName = "CODE" And FieldWidth <> 6 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为6" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为6" & vbCrLf)
                                     End If
-                                    If FieldName = "EMBED" And Fteilwidth <> 8 Then ' 字段宽度错误
+                                    If FieldName = "EMBED" And FieldWidth <> 8 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为8" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为8" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NO" Or FieldName = "SHAPETYPE") And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NO" Or FieldName = "SHAPETYPE") And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
-                                    If (FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And Fteilwidth <> 11 Then ' 字段宽度错误
+                                    If (FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And FieldWidth <> 11 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为11" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为11" & vbCrLf)
                                     End If
-                                    If (FieldName = "S_POINT" Or FieldName = "E_POINT") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "S_POINT" Or FieldName = "E_POINT") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If (FieldName = "MATERIAL" Or FieldName = "PSIZE" Or FieldName = "INTERFACE") And Fteilwidth <> 20 Then ' 字段宽度错误
+                                    If (FieldName = "MATERIAL" Or FieldName = "PSIZE" Or FieldName = "INTERFACE") And FieldWidth <> 20 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为20" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为20" & vbCrLf)
                                     End If
-                                    If FieldName = "LNO" And Fteilwidth <> 23 Then ' 字段宽度错误
+                                    If FieldName = "LNO" And FieldWidth <> 23 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为23" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为23" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If FieldName = "ADDRESS" And Fteilwidth <> 80 Then ' 字段宽度错误
+                                    If FieldName = "ADDRESS" And FieldWidth <> 80 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为80" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为80" & vbCrLf)
                                     End If
-                                    If FieldName = "NOTE" And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If FieldName = "NOTE" And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
@@ -222,7 +218,7 @@ Partial Public Class frmExamenew
                                 ' list, even if its type or width was just reported wrong. The
                                 ' valid count measures which fields are present, not whether they
                                 ' are correct.
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             ' LJM is type-checked like the other long-integer fields. However, it
                             ' is left out of the valid count, so the table may have it or not
                             ' without changing the required total.
@@ -232,24 +228,24 @@ Partial Public Class frmExamenew
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "S_DEEP", "IN_ELEV", "E_DEEP", "OUT_ELEV", "PIPELENGTH" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SDATE", "UPDATETIME", "MDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             ' An unknown field name is counted twice: as an invalid field, and as
                             ' a wrong field that takes the next error number.
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
@@ -257,112 +253,112 @@ Partial Public Class frmExamenew
                     ' The pipe total is 39: 25 text names, 6 long-integer names excluding LJM, 5
                     ' doubles and 3 dates. A missing or extra standard name changes this count,
                     ' and the mismatch is itself reported as one more wrong field.
-                    If validFiledCount <> 39 Then
+                    If ValidFieldCount <> 39 Then
                         WrongFieldCount = WrongFieldCount + 1
                         ' The count mismatch is printed after a blank line and numbered with "."
                         ' rather than "、", which sets it apart from the per-field errors.
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为39" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为39" & vbCrLf)
                     End If
                 ' Conduit tables share the pipe rules. They add CONDUIT_STYLE1/2, the SHAPE_DATA
                 ' doubles and SHAPE_XYDATA, and they have no PSIZE, PRESSURE_TYPE or
                 ' INVERT_SILPHON.
                 Case "HS_CONDUIT", "YS_CONDUIT", "WS_CONDUIT", "PS_CONDUIT"
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             Case "PRJ_NO", "PRJ_NAME", "LNO", "S_POINT", "E_POINT", "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "CONDUIT_STYLE1", "CONDUIT_STYLE2", "TYPE", "CODE", "MATERIAL", "SHAPETYPE", "FLOWDIR", "EMBED", "INTERFACE", "ADDRESS", "DATASOURCE", "SUNIT", "STATUS", "ENAME", "DESIGN_DEPT", "CONSTER_DEPT", "BELONG", "OPERATOR", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "FLOWDIR" Or FieldName = "DATASOURCE" Or FieldName = "STATUS") And Fteilwidth <> 1 Then ' 字段宽度错误
+                                    If (FieldName = "FLOWDIR" Or FieldName = "DATASOURCE" Or FieldName = "STATUS") And FieldWidth <> 1 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为1" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为1" & vbCrLf)
                                     End If
                                     ' CONDUIT_STYLE1 shares the width of 4 used by TYPE.
                                     ' CONDUIT_STYLE2 takes the width of 20 that PSIZE has in pipe
                                     ' tables.
-                                    If (FieldName = "CONDUIT_STYLE1" Or FieldName = "TYPE") And Fteilwidth <> 4 Then ' 字段宽度错误
+                                    If (FieldName = "CONDUIT_STYLE1" Or FieldName = "TYPE") And FieldWidth <> 4 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为4" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为4" & vbCrLf)
                                     End If
-                                    If FieldName = "CODE" And Fteilwidth <> 6 Then ' 字段宽度错误
+                                    If FieldName = "CODE" And FieldWidth <> 6 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为6" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为6" & vbCrLf)
                                     End If
-                                    If FieldName = "EMBED" And Fteilwidth <> 8 Then ' 字段宽度错误
+                                    If FieldName = "EMBED" And FieldWidth <> 8 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为8" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为8" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NO" Or FieldName = "SHAPETYPE") And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NO" Or FieldName = "SHAPETYPE") And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
-                                    If (FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And Fteilwidth <> 11 Then ' 字段宽度错误
+                                    If (FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And FieldWidth <> 11 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为11" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为11" & vbCrLf)
                                     End If
-                                    If (FieldName = "S_POINT" Or FieldName = "E_POINT") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "S_POINT" Or FieldName = "E_POINT") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If (FieldName = "CONDUIT_STYLE2" Or FieldName = "MATERIAL" Or FieldName = "INTERFACE") And Fteilwidth <> 20 Then ' 字段宽度错误
+                                    If (FieldName = "CONDUIT_STYLE2" Or FieldName = "MATERIAL" Or FieldName = "INTERFACE") And FieldWidth <> 20 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为20" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为20" & vbCrLf)
                                     End If
-                                    If FieldName = "LNO" And Fteilwidth <> 23 Then ' 字段宽度错误
+                                    If FieldName = "LNO" And FieldWidth <> 23 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为23" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为23" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If FieldName = "ADDRESS" And Fteilwidth <> 80 Then ' 字段宽度错误
+                                    If FieldName = "ADDRESS" And FieldWidth <> 80 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为80" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为80" & vbCrLf)
                                     End If
-                                    If FieldName = "NOTE" And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If FieldName = "NOTE" And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "GRADE", "SERVICELIFE", "SHAPE_XYDATA", "PLAN", "CONDUIT_TYPE", "LJM" ' 长整型
                                 If FieldType <> "INT32" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "S_DEEP", "IN_ELEV", "E_DEEP", "OUT_ELEV", "SHAPE_DATA1", "SHAPE_DATA2", "SHAPE_DATA3", "SHAPE_DATA4", "PIPELENGTH" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SDATE", "UPDATETIME", "MDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next
                     ' The conduit total is 43: 26 text names, 5 long-integer names excluding LJM,
                     ' 9 doubles and 3 dates.
-                    If validFiledCount <> 43 Then
+                    If ValidFieldCount <> 43 Then
                         WrongFieldCount = WrongFieldCount + 1
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为43" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为43" & vbCrLf)
                     End If
                 ' River tables are matched so they are not listed as extra tables, but no field is
                 ' checked. Their summary therefore reports no wrong fields. The same applies to
@@ -373,363 +369,363 @@ Partial Public Class frmExamenew
                 ' their well and outfall fields.
                 Case "HS_MANHOLE", "YS_MANHOLE", "WS_MANHOLE", "PS_MANHOLE"
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OFFSET", "CODE", "MODEL", "WELLSHAPE", "WELLSIZE", "WELLMATERIAL", "ADDRESS", "DATASOURCE", "VISIBILITY", "SUNIT", "STATUS", "ENAME", "DESIGN_DEPT", "CONSTER_DEPT", "BELONG", "OPERATOR", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And Fteilwidth <> 1 Then ' 字段宽度错误
+                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And FieldWidth <> 1 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为1" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为1" & vbCrLf)
                                     End If
-                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And Fteilwidth <> 4 Then ' 字段宽度错误
+                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And FieldWidth <> 4 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为4" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为4" & vbCrLf)
                                     End If
-                                    If FieldName = "CODE" And Fteilwidth <> 6 Then ' 字段宽度错误
+                                    If FieldName = "CODE" And FieldWidth <> 6 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为6" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为6" & vbCrLf)
                                     End If
-                                    If FieldName = "WELLSHAPE" And Fteilwidth <> 8 Then ' 字段宽度错误
+                                    If FieldName = "WELLSHAPE" And FieldWidth <> 8 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为8" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为8" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NO" Or FieldName = "WELLMATERIAL") And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NO" Or FieldName = "WELLMATERIAL") And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
                                     ' In point-type tables MAPCODE shares the width of 11 used by
                                     ' the two system ID fields.
-                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And Fteilwidth <> 11 Then ' 字段宽度错误
+                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And FieldWidth <> 11 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为11" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为11" & vbCrLf)
                                     End If
                                     ' In point-type tables EXP_NO and OFFSET take the width of 18
                                     ' that S_POINT and E_POINT have in line tables.
-                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If (FieldName = "MODEL" Or FieldName = "WELLSIZE") And Fteilwidth <> 20 Then ' 字段宽度错误
+                                    If (FieldName = "MODEL" Or FieldName = "WELLSIZE") And FieldWidth <> 20 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为20" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为20" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If FieldName = "ADDRESS" And Fteilwidth <> 80 Then ' 字段宽度错误
+                                    If FieldName = "ADDRESS" And FieldWidth <> 80 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为80" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为80" & vbCrLf)
                                     End If
-                                    If FieldName = "NOTE" And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If FieldName = "NOTE" And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "WELLPIPES", "POINTPOSITION", "MANHOLE_TYPE", "LJM" ' 长整型
                                 If FieldType <> "INT32" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "X", "Y", "HIGH", "WELLDEEP", "ROTATION", "WATERDEEP", "MUDDEEP" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SDATE", "UPDATETIME", "MDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next
                     ' The manhole total is 37: 24 text names, 3 long-integer names excluding LJM,
                     ' 7 doubles and 3 dates.
-                    If validFiledCount <> 37 Then
+                    If ValidFieldCount <> 37 Then
                         WrongFieldCount = WrongFieldCount + 1
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为37" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为37" & vbCrLf)
                     End If
                 ' Comb tables follow the manhole rules, but add INLET_TYPE and drop WATERDEEP and
                 ' MUDDEEP.
                 Case "HS_COMB", "YS_COMB", "WS_COMB", "PS_COMB"
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OFFSET", "CODE", "WELLSHAPE", "WELLSIZE", "WELLMATERIAL", "MODEL", "ADDRESS", "DATASOURCE", "VISIBILITY", "SUNIT", "", "STATUS", "ENAME", "DESIGN_DEPT", "CONSTER_DEPT", "BELONG", "OPERATOR", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And Fteilwidth <> 1 Then ' 字段宽度错误
+                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And FieldWidth <> 1 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为1" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为1" & vbCrLf)
                                     End If
-                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And Fteilwidth <> 4 Then ' 字段宽度错误
+                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And FieldWidth <> 4 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为4" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为4" & vbCrLf)
                                     End If
-                                    If FieldName = "CODE" And Fteilwidth <> 6 Then ' 字段宽度错误
+                                    If FieldName = "CODE" And FieldWidth <> 6 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为6" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为6" & vbCrLf)
                                     End If
-                                    If FieldName = "WELLSHAPE" And Fteilwidth <> 8 Then ' 字段宽度错误
+                                    If FieldName = "WELLSHAPE" And FieldWidth <> 8 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为8" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为8" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NO" Or FieldName = "WELLMATERIAL") And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NO" Or FieldName = "WELLMATERIAL") And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
-                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And Fteilwidth <> 11 Then ' 字段宽度错误
+                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And FieldWidth <> 11 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为11" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为11" & vbCrLf)
                                     End If
-                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If (FieldName = "MODEL" Or FieldName = "WELLSIZE") And Fteilwidth <> 20 Then ' 字段宽度错误
+                                    If (FieldName = "MODEL" Or FieldName = "WELLSIZE") And FieldWidth <> 20 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为20" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为20" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If FieldName = "ADDRESS" And Fteilwidth <> 80 Then ' 字段宽度错误
+                                    If FieldName = "ADDRESS" And FieldWidth <> 80 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为80" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为80" & vbCrLf)
                                     End If
-                                    If FieldName = "NOTE" And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If FieldName = "NOTE" And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "INLET_TYPE", "WELLPIPES", "POINTPOSITION", "COMB_TYPE", "LJM" ' 长整型
                                 If FieldType <> "INT32" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "X", "Y", "HIGH", "WELLDEEP", "ROTATION" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SDATE", "UPDATETIME", "MDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next
                     ' The comb total is 36: 24 named text fields, 4 long-integer names excluding
                     ' LJM, 5 doubles and 3 dates.
-                    If validFiledCount <> 36 Then
+                    If ValidFieldCount <> 36 Then
                         WrongFieldCount = WrongFieldCount + 1
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为36" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为36" & vbCrLf)
                     End If
                 ' Outfall tables replace the well fields with outfall shape, flap and
                 ' receiving-water fields, and use BOTTOM_ELEV in place of WELLDEEP.
                 Case "HS_OUTFALL", "YS_OUTFALL", "WS_OUTFALL", "PS_OUTFALL"
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OUTFALLSHAPE", "OFFSET", "CODE", "FLAP_MATERAIL", "RECEIVEWATER", "ADDRESS", "DATASOURCE", "VISIBILITY", "SUNIT", "", "STATUS", "ENAME", "DESIGN_DEPT", "CONSTER_DEPT", "BELONG", "OPERATOR", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And Fteilwidth <> 1 Then ' 字段宽度错误
+                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And FieldWidth <> 1 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为1" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为1" & vbCrLf)
                                     End If
-                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And Fteilwidth <> 4 Then ' 字段宽度错误
+                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And FieldWidth <> 4 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为4" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为4" & vbCrLf)
                                     End If
-                                    If FieldName = "CODE" And Fteilwidth <> 6 Then ' 字段宽度错误
+                                    If FieldName = "CODE" And FieldWidth <> 6 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为6" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为6" & vbCrLf)
                                     End If
                                     ' OUTFALLSHAPE and FLAP_MATERAIL are matched with exactly this
                                     ' spelling, so a field spelled differently in the database
                                     ' lands in the invalid-field branch.
-                                    If (FieldName = "PRJ_NO" Or FieldName = "OUTFALLSHAPE" Or FieldName = "FLAP_MATERAIL") And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NO" Or FieldName = "OUTFALLSHAPE" Or FieldName = "FLAP_MATERAIL") And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
-                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And Fteilwidth <> 11 Then ' 字段宽度错误
+                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And FieldWidth <> 11 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为11" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为11" & vbCrLf)
                                     End If
-                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If FieldName = "RECEIVEWATER" And Fteilwidth <> 20 Then ' 字段宽度错误
+                                    If FieldName = "RECEIVEWATER" And FieldWidth <> 20 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为20" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为20" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If FieldName = "ADDRESS" And Fteilwidth <> 80 Then ' 字段宽度错误
+                                    If FieldName = "ADDRESS" And FieldWidth <> 80 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为80" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为80" & vbCrLf)
                                     End If
-                                    If FieldName = "NOTE" And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If FieldName = "NOTE" And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "OUTFALLTYPE", "POINTPOSITION", "OUTFALL_TYPE", "FLAP", "LJM" ' 长整型
                                 If FieldType <> "INT32" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "X", "Y", "HIGH", "BOTTOM_ELEV", "ROTATION", "FLAP_DIAMETER", "FLAP_TOPELE", "FLAP_BOTELE" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SDATE", "UPDATETIME", "MDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next
                     ' The outfall tables are held to a standard of 38 valid fields.
-                    If validFiledCount <> 38 Then
+                    If ValidFieldCount <> 38 Then
                         WrongFieldCount = WrongFieldCount + 1
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为38" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为38" & vbCrLf)
                     End If
                 ' Point tables keep the manhole numeric fields but have no well shape, size,
                 ' material or model text fields.
                 Case "HS_POINT", "YS_POINT", "WS_POINT", "PS_POINT"
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             Case "PRJ_NO", "PRJ_NAME", "MAPCODE", "EXP_NO", "SEWAGESYSTEM_ID", "STORMSYSTEM_ID", "TYPE", "OFFSET", "CODE", "ADDRESS", "DATASOURCE", "VISIBILITY", "SUNIT", "STATUS", "ENAME", "DESIGN_DEPT", "CONSTER_DEPT", "BELONG", "OPERATOR", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And Fteilwidth <> 1 Then ' 字段宽度错误
+                                    If (FieldName = "DATASOURCE" Or FieldName = "STATUS") And FieldWidth <> 1 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为1" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为1" & vbCrLf)
                                     End If
-                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And Fteilwidth <> 4 Then ' 字段宽度错误
+                                    If (FieldName = "TYPE" Or FieldName = "VISIBILITY") And FieldWidth <> 4 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为4" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为4" & vbCrLf)
                                     End If
-                                    If FieldName = "CODE" And Fteilwidth <> 6 Then ' 字段宽度错误
+                                    If FieldName = "CODE" And FieldWidth <> 6 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为6" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为6" & vbCrLf)
                                     End If
-                                    If FieldName = "PRJ_NO" And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If FieldName = "PRJ_NO" And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
-                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And Fteilwidth <> 11 Then ' 字段宽度错误
+                                    If (FieldName = "MAPCODE" Or FieldName = "SEWAGESYSTEM_ID" Or FieldName = "STORMSYSTEM_ID") And FieldWidth <> 11 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为11" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为11" & vbCrLf)
                                     End If
-                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "EXP_NO" Or FieldName = "OFFSET") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "PRJ_NAME" Or FieldName = "SUNIT" Or FieldName = "ENAME" Or FieldName = "DESIGN_DEPT" Or FieldName = "CONSTER_DEPT" Or FieldName = "BELONG" Or FieldName = "OPERATOR") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If FieldName = "ADDRESS" And Fteilwidth <> 80 Then ' 字段宽度错误
+                                    If FieldName = "ADDRESS" And FieldWidth <> 80 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为80" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为80" & vbCrLf)
                                     End If
-                                    If FieldName = "NOTE" And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If FieldName = "NOTE" And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "WELLPIPES", "POINTPOSITION", "POINT_TYPE", "LJM" ' 长整型
                                 If FieldType <> "INT32" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "X", "Y", "HIGH", "WELLDEEP", "ROTATION", "WATERDEEP", "MUDDEEP" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SDATE", "UPDATETIME", "MDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next
                     ' The point total is 33: 20 text names, 3 long-integer names excluding LJM, 7
                     ' doubles and 3 dates.
-                    If validFiledCount <> 33 Then
+                    If ValidFieldCount <> 33 Then
                         WrongFieldCount = WrongFieldCount + 1
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为33" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为33" & vbCrLf)
                     End If
                 ' These facility families are matched only so they are not reported as extra
                 ' tables. No field is checked, so their summary always reports no wrong fields.
@@ -749,57 +745,57 @@ Partial Public Class frmExamenew
                 Case "HS_DETECT_ZY", "YS_DETECT_ZY", "WS_DETECT_ZY", "PS_DETECT_ZY" ' 实体检测属性表
 
                     For FieldCount = 0 To AllFieldCount - 1 ' 逐字段检查
-                        FieldName = dt.Columns(FieldCount).ColumnName.ToString.ToUpper
+                        FieldName = dt.Columns(FieldCount).ColumnName.ToUpper
                         FieldType = dt.Columns(FieldCount).DataType.Name.ToUpper
-                        Fteilwidth = CInt(dt.Columns(FieldCount).MaxLength.ToString)
+                        FieldWidth = dt.Columns(FieldCount).MaxLength
                         Select Case FieldName
                             Case "WORKID", "EXP_NO", "S_POINT", "E_POINT", "DETECTDEP", "DETECT_PERSON", "DETECT_METHOD", "PIPE_BLOCK", "FUNC_DEFECT", "STRUCT_DEFECT", "PROBLEM", "VIDEO_FILENAME", "REPORT_DEPT", "NOTE"
                                 If FieldType = "STRING" Then ' 字段类型为文本的字段
-                                    If (FieldName = "DETECT_DIR") And Fteilwidth <> 8 Then ' 字段宽度错误
+                                    If (FieldName = "DETECT_DIR") And FieldWidth <> 8 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为8" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为8" & vbCrLf)
                                     End If
-                                    If (FieldName = "FUNC_DEFECT" Or FieldName = "STRUCT_DEFECT") And Fteilwidth <> 10 Then ' 字段宽度错误
+                                    If (FieldName = "FUNC_DEFECT" Or FieldName = "STRUCT_DEFECT") And FieldWidth <> 10 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为10" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为10" & vbCrLf)
                                     End If
-                                    If (FieldName = "S_POINT" Or FieldName = "E_POINT") And Fteilwidth <> 14 Then ' 字段宽度错误
+                                    If (FieldName = "S_POINT" Or FieldName = "E_POINT") And FieldWidth <> 14 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为14" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为14" & vbCrLf)
                                     End If
                                     ' WORKID has the width of 18 that EXP_NO and OFFSET have in
                                     ' the facility tables.
-                                    If (FieldName = "WORKID") And Fteilwidth <> 18 Then ' 字段宽度错误
+                                    If (FieldName = "WORKID") And FieldWidth <> 18 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为18" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为18" & vbCrLf)
                                     End If
-                                    If FieldName = "EXP_NO" And Fteilwidth <> 26 Then ' 字段宽度错误
+                                    If FieldName = "EXP_NO" And FieldWidth <> 26 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为26" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为26" & vbCrLf)
                                     End If
-                                    If FieldName = "DETECT_PERSON" And Fteilwidth <> 30 Then ' 字段宽度错误
+                                    If FieldName = "DETECT_PERSON" And FieldWidth <> 30 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为30" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为30" & vbCrLf)
                                     End If
-                                    If (FieldName = "DETECTDEP" Or FieldName = "REPORT_DEPT") And Fteilwidth <> 50 Then ' 字段宽度错误
+                                    If (FieldName = "DETECTDEP" Or FieldName = "REPORT_DEPT") And FieldWidth <> 50 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为50" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为50" & vbCrLf)
                                     End If
-                                    If (FieldName = "PIPE_BLOCK" Or FieldName = "VIDEO_FILENAME" Or FieldName = "NOTE") And Fteilwidth <> 100 Then ' 字段宽度错误
+                                    If (FieldName = "PIPE_BLOCK" Or FieldName = "VIDEO_FILENAME" Or FieldName = "NOTE") And FieldWidth <> 100 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为100" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为100" & vbCrLf)
                                     End If
                                     ' PROBLEM must be 255, the largest width an Access Text field
                                     ' allows.
-                                    If FieldName = "PROBLEM" And Fteilwidth <> 255 Then ' 字段宽度错误
+                                    If FieldName = "PROBLEM" And FieldWidth <> 255 Then ' 字段宽度错误
                                         WrongFieldCount = WrongFieldCount + 1
-                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & CStr(Fteilwidth) & "是错误的，标准值为255" & vbCrLf)
+                                        Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",宽度" & FieldWidth & "是错误的，标准值为255" & vbCrLf)
                                     End If
                                 Else ' 字段类型不为文本的字段
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为文本型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             ' DETECT_DIR is on the long-integer list, so it is checked as Int32.
                             ' Only REPAIR_INDEX and MAINTAIN_INDEX are doubles, and only
                             ' SAMPLETIME and REPORTDATE are dates in this family.
@@ -809,32 +805,32 @@ Partial Public Class frmExamenew
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为长整型" & vbCrLf)
                                 End If
                                 If FieldName <> "LJM" Then
-                                    validFiledCount = validFiledCount + 1
+                                    ValidFieldCount = ValidFieldCount + 1
                                 End If
                             Case "REPAIR_INDEX", "MAINTAIN_INDEX" ' 双精度数据
                                 If FieldType <> "DOUBLE" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为双精度型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case "SAMPLETIME", "REPORTDATE" ' 日期型的字段
                                 If FieldType <> "DATETIME" Then
                                     WrongFieldCount = WrongFieldCount + 1
                                     Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",类型是错误的，标准为日期型" & vbCrLf)
                                 End If
-                                validFiledCount = validFiledCount + 1
+                                ValidFieldCount = ValidFieldCount + 1
                             Case Else
-                                EmptyFieldCount = EmptyFieldCount + 1
+                                InvalidFieldCount = InvalidFieldCount + 1
                                 WrongFieldCount = WrongFieldCount + 1
                                 Print(1, WrongFieldCount.ToString & "、字段：" & FieldName & ",名称不标准，为无效字段" & vbCrLf)
                         End Select
                     Next
                     ' The detection total is 21: 14 text names, 3 long-integer names excluding
                     ' LJM, 2 doubles and 2 dates.
-                    If validFiledCount <> 21 Then
+                    If ValidFieldCount <> 21 Then
                         WrongFieldCount = WrongFieldCount + 1
                         Print(1, vbCrLf)
-                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & validFiledCount.ToString & "是错误的，标准的有效字段数应为21" & vbCrLf)
+                        Print(1, WrongFieldCount.ToString & ".数据库表<" & TableName1 & ">有效字段数量为" & ValidFieldCount.ToString & "是错误的，标准的有效字段数应为21" & vbCrLf)
                     End If
                 ' Any selected table outside the recognised families is only added to the
                 ' extra-table list. Its fields are not checked, and the summary below still
