@@ -1,7 +1,5 @@
 Imports System.Data.OleDb
 Imports System.Math
-Imports System.Security.Principal
-Imports System.Object
 
 Partial Public Class frmExamenew
     Inherits System.Windows.Forms.Form
@@ -14,14 +12,14 @@ Partial Public Class frmExamenew
     ''' report is written then. Returns True otherwise, even if every table failed to read.
     ''' </summary>
     Public Function ExamePipePSZDNull(ByVal NewFileStr As String) As Boolean '检查排水空间实体为空的记录
-        Dim CheckSZ As Boolean
+        Dim IsNewPipe As Boolean
         Dim FileStr As String = ""
         Dim FilePath As String = ""
         Dim RsCount As Long = 0
 
-        ' CheckSZ is False only when the combo text is exactly "存量排水管道". Any other text, including
-        ' an empty one, adds the extra field groups guarded by CheckSZ in every branch below.
-        CheckSZ = IIf(ComboDataType.Text = "存量排水管道", False, True)
+        ' IsNewPipe is False only when the combo text is exactly "存量排水管道". Any other text, including
+        ' an empty one, adds the extra field groups guarded by IsNewPipe in every branch below.
+        IsNewPipe = IIf(ComboDataType.Text = "存量排水管道", False, True)
 
         FileStr = ReturnFileName(NewFileStr)
         FilePath = ReturnFilePathStr(NewFileStr)
@@ -87,14 +85,14 @@ Partial Public Class frmExamenew
         Print(1, "======================================================================" & vbCrLf & vbCrLf)
 
         Dim I As Integer
-        Dim H As Long = 0
+        Dim JLS As Long = 0
         Dim Table_Str As String = ""
         Dim FileBh As String = ""
         Dim TmpStr As String = ""
         For I = 0 To ListBoxSelect.Items.Count - 1
-            ' H counts faulty records per table. It is reset here so the per-table count and
+            ' JLS counts faulty records per table. It is reset here so the per-table count and
             ' percentage cover one table only.
-            H = 0
+            JLS = 0
             ' The table name is upper-cased so the comparisons with "HS_PIPE" and "WS_PIPE" below
             ' match whatever case the list holds.
             Table_Str = UCase(ListBoxSelect.Items(I))
@@ -176,9 +174,9 @@ Partial Public Class frmExamenew
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
                             End If
-                            ' These fields are required only when CheckSZ is True, that is, for
+                            ' These fields are required only when IsNewPipe is True, that is, for
                             ' any data type other than "存量排水管道".
-                            If CheckSZ = True Then
+                            If IsNewPipe = True Then
                                 If objRd("ServiceLife").ToString = "" Then TmpStr = IIf(TmpStr = "", "ServiceLife", TmpStr & ",ServiceLife")
                                 If objRd("EmBed").ToString = "" Then TmpStr = IIf(TmpStr = "", "EmBed", TmpStr & ",EmBed")
                                 If objRd("Interface").ToString = "" Then TmpStr = IIf(TmpStr = "", "Interface", TmpStr & ",Interface")
@@ -190,18 +188,18 @@ Partial Public Class frmExamenew
                             End If
 
 
-                            ' A record counts once in H however many of its fields are empty.
+                            ' A record counts once in JLS however many of its fields are empty.
                             If TmpStr <> "" Then
-                                H = H + 1
-                                ' Format(H, "") writes H as a plain number. A record's report line
+                                JLS = JLS + 1
+                                ' Format(JLS, "") writes JLS as a plain number. A record's report line
                                 ' looks like "3,管段编号<L12>记录为空的字段包括：Grade,Code".
-                                Print(1, Format(H, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
+                                Print(1, Format(JLS, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
 
                             End If
                         Case Is = "CONDUIT"
                             ' Conduits are identified by Lno like pipes. Their list adds the
                             ' Conduit_Style and Shape_Data fields and drops PSize, Pressure_Type
-                            ' and Invert_Silphon. EmBed is required here whatever CheckSZ is.
+                            ' and Invert_Silphon. EmBed is required here whatever IsNewPipe is.
                             BDH = objRd("Lno")
                             If objRd("Prj_No").ToString = "" Then TmpStr = IIf(TmpStr = "", "Prj_No", TmpStr & ",Prj_No")
                             If objRd("Prj_Name").ToString = "" Then TmpStr = IIf(TmpStr = "", "Prj_Name", TmpStr & ",Prj_Name")
@@ -239,7 +237,7 @@ Partial Public Class frmExamenew
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
                             End If
-                            If CheckSZ = True Then
+                            If IsNewPipe = True Then
                                 If objRd("ServiceLife").ToString = "" Then TmpStr = IIf(TmpStr = "", "ServiceLife", TmpStr & ",ServiceLife")
                                 If objRd("Interface").ToString = "" Then TmpStr = IIf(TmpStr = "", "Interface", TmpStr & ",Interface")
 
@@ -250,8 +248,8 @@ Partial Public Class frmExamenew
                             End If
 
                             If TmpStr <> "" Then
-                                H = H + 1
-                                Print(1, Format(H, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
+                                JLS = JLS + 1
+                                Print(1, Format(JLS, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
 
                             End If
                         ' RIVER has no required-field list here. Its records are counted toward
@@ -296,7 +294,7 @@ Partial Public Class frmExamenew
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
                             End If
-                            If CheckSZ = True Then
+                            If IsNewPipe = True Then
                                 If objRd("PointPosition").ToString = "" Then TmpStr = IIf(TmpStr = "", "PointPosition", TmpStr & ",PointPosition")
                                 If objRd("Ename").ToString = "" Then TmpStr = IIf(TmpStr = "", "Ename", TmpStr & ",Ename")
                                 If objRd("Design_Dept").ToString = "" Then TmpStr = IIf(TmpStr = "", "Design_Dept", TmpStr & ",Design_Dept")
@@ -305,8 +303,8 @@ Partial Public Class frmExamenew
                             End If
 
                             If TmpStr <> "" Then
-                                H = H + 1
-                                Print(1, Format(H, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
+                                JLS = JLS + 1
+                                Print(1, Format(JLS, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
 
                             End If
                         Case Is = "COMB"
@@ -341,7 +339,7 @@ Partial Public Class frmExamenew
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
                             End If
-                            If CheckSZ = True Then
+                            If IsNewPipe = True Then
                                 If objRd("WellPipes").ToString = "" Then TmpStr = IIf(TmpStr = "", "WellPipes", TmpStr & ",WellPipes")
                                 If objRd("PointPosition").ToString = "" Then TmpStr = IIf(TmpStr = "", "PointPosition", TmpStr & ",PointPosition")
                                 If objRd("Ename").ToString = "" Then TmpStr = IIf(TmpStr = "", "Ename", TmpStr & ",Ename")
@@ -350,8 +348,8 @@ Partial Public Class frmExamenew
                                 If objRd("Belong").ToString = "" Then TmpStr = IIf(TmpStr = "", "Belong", TmpStr & ",Belong")
                             End If
                             If TmpStr <> "" Then
-                                H = H + 1
-                                Print(1, Format(H, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
+                                JLS = JLS + 1
+                                Print(1, Format(JLS, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
 
                             End If
                         Case Is = "OUTFALL"
@@ -389,7 +387,7 @@ Partial Public Class frmExamenew
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
                             End If
-                            If CheckSZ = True Then
+                            If IsNewPipe = True Then
                                 If objRd("PointPosition").ToString = "" Then TmpStr = IIf(TmpStr = "", "PointPosition", TmpStr & ",PointPosition")
                                 If objRd("Visibility").ToString = "" Then TmpStr = IIf(TmpStr = "", "Visibility", TmpStr & ",Visibility")
                                 If objRd("Ename").ToString = "" Then TmpStr = IIf(TmpStr = "", "Ename", TmpStr & ",Ename")
@@ -399,8 +397,8 @@ Partial Public Class frmExamenew
                             End If
 
                             If TmpStr <> "" Then
-                                H = H + 1
-                                Print(1, Format(H, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
+                                JLS = JLS + 1
+                                Print(1, Format(JLS, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
 
                             End If
                         Case Is = "POINT"
@@ -429,7 +427,7 @@ Partial Public Class frmExamenew
                             Else
                                 If objRd("StormSystem_ID").ToString = "" Then TmpStr = IIf(TmpStr = "", "StormSystem_ID", TmpStr & ",StormSystem_ID")
                             End If
-                            If CheckSZ = True Then
+                            If IsNewPipe = True Then
                                 If objRd("WellPipes").ToString = "" Then TmpStr = IIf(TmpStr = "", "WellPipes", TmpStr & ",WellPipes")
                                 If objRd("Visibility").ToString = "" Then TmpStr = IIf(TmpStr = "", "Visibility", TmpStr & ",Visibility")
                                 If objRd("Ename").ToString = "" Then TmpStr = IIf(TmpStr = "", "Ename", TmpStr & ",Ename")
@@ -439,8 +437,8 @@ Partial Public Class frmExamenew
                             End If
 
                             If TmpStr <> "" Then
-                                H = H + 1
-                                Print(1, Format(H, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
+                                JLS = JLS + 1
+                                Print(1, Format(JLS, "") & ",管段编号<" & BDH & ">记录为空的字段包括：" & TmpStr & vbCrLf)
 
                             End If
                         ' These types have no required-field list here. Their records are counted
@@ -479,16 +477,16 @@ gotodian1:
                 objRd.Close()
 
                 Print(1, vbCrLf)
-                ' An empty table leaves RsCount - 1 at 0 and H at 0, so it takes this branch and
-                ' never reaches the division. When H > 0, at least one record was read, so the
+                ' An empty table leaves RsCount - 1 at 0 and JLS at 0, so it takes this branch and
+                ' never reaches the division. When JLS > 0, at least one record was read, so the
                 ' divisor is at least 1.
-                If H <= 0 Then
+                If JLS <= 0 Then
                     Print(1, "检查【" & Table_Str & "】表" & (RsCount - 1).ToString & "条记录，没有发现<非空字段>的内容是空的记录。" & vbCrLf)
                 Else
-                    ' The percentage is 100 * H over the records read, formatted with two decimals
+                    ' The percentage is 100 * JLS over the records read, formatted with two decimals
                     ' and at least one integer digit. Example: 12 faulty records out of 480 give
                     ' "2.50", and 1 out of 240 gives "0.42".
-                    Print(1, "检查【" & Table_Str & "】表" & (RsCount - 1).ToString & "条记录，一共发现" & H.ToString & "条<非空字段>的内容是空的记录，占" & Format((100 * H) / (RsCount - 1), "#0.00") & "%。" & vbCrLf)
+                    Print(1, "检查【" & Table_Str & "】表" & (RsCount - 1).ToString & "条记录，一共发现" & JLS.ToString & "条<非空字段>的内容是空的记录，占" & Format((100 * JLS) / (RsCount - 1), "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
                 Call PrintExameError(Table_Str, objRd)

@@ -7,8 +7,8 @@ Partial Public Class frmExamenew
         Dim TableName As String = ""
         Dim FileNameStr As String = ""
         Dim FilePathStr As String = ""
-        Dim W As Long = 0
-        Dim WStr As String = ""
+        Dim ErrRecCount As Long = 0
+        Dim ExameCode As String = ""
         Dim StreetStr As String
         StreetStr = ","
         StreetStr = StreetStr + "03001,03002,03003,03004,03005,03006,03007,03008,03009,03010,"
@@ -44,7 +44,7 @@ Partial Public Class frmExamenew
         End Try
 
 
-        W = 0
+        ErrRecCount = 0
 
         ' MkDir throws when a folder already exists. Each fallback level starts one folder deeper,
         ' so the remaining folders are still created.
@@ -85,7 +85,7 @@ Partial Public Class frmExamenew
                 ' remaining records and its summary, with a note of the error. The loop then
                 ' moves on to the next table.
                 Try
-                    W = 0
+                    ErrRecCount = 0
                     objCmd = New OleDbCommand("Select * From [" + TabNameStr + "]", Conn)
                     objRd = objCmd.ExecuteReader
 
@@ -100,34 +100,34 @@ Partial Public Class frmExamenew
                         ' Point code layout: characters 1-2 are the type, 3-6 the year
                         ' (2000-2050), 7-11 the street code, and the total length is 18. A
                         ' non-numeric year gives Val 0, so it is reported as a year error.
-                        WStr = ""
+                        ExameCode = ""
                         If Mid(PDH, 1, 2) <> Mid(TabNameStr, 1, 2) Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "排水管点表名称和管点编码类型不符"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "排水管点表名称和管点编码类型不符"
                         End If
                         If (Val(Mid(PDH, 3, 4)) < 2000) Or (Val(Mid(PDH, 3, 4)) > 2050) Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "年份【" & Mid(PDH, 3, 4) & "】错误"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "年份【" & Mid(PDH, 3, 4) & "】错误"
                         End If
 
                         ' This is a substring test of the 5-character slice against the
                         ' comma-delimited StreetStr list.
                         If Not StreetStr.Contains(Mid(PDH, 7, 5)) Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "街道代码【" & Mid(PDH, 7, 5) & "】不存在"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "街道代码【" & Mid(PDH, 7, 5) & "】不存在"
                         End If
 
                         If PDH.Length <> 18 Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "编码位数【" & PDH.Length.ToString & "】不正确，应为18位"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "编码位数【" & PDH.Length.ToString & "】不正确，应为18位"
                         End If
 
-                        If WStr <> "" Then
-                            W = W + 1
+                        If ExameCode <> "" Then
+                            ErrRecCount = ErrRecCount + 1
                             ' The table heading is printed only before the first error. Tables
-                            ' without errors get their heading in the W <= 0 branch.
-                            If W = 1 Then
+                            ' without errors get their heading in the ErrRecCount <= 0 branch.
+                            If ErrRecCount = 1 Then
                                 Print(1, "----------------------------------------------------------------------" + vbCrLf)
                                 Print(1, "【" + TabNameStr + "】排水管点编码问题如下：" + vbCrLf)
                             End If
-                            WStr = PDH + vbTab + WStr
-                            Print(1, Format(W, "") + vbTab + WStr + vbCrLf)
+                            ExameCode = PDH + vbTab + ExameCode
+                            Print(1, Format(ErrRecCount, "") + vbTab + ExameCode + vbCrLf)
                         End If
 
                         RecID = RecID + 1
@@ -135,14 +135,14 @@ Partial Public Class frmExamenew
                     End While
                     objRd.Close()
                     Print(1, vbCrLf)
-                    If W <= 0 Then
+                    If ErrRecCount <= 0 Then
                         Print(1, "----------------------------------------------------------------------" + vbCrLf)
                         Print(1, "【" + TabNameStr + "】排水管点编码问题如下：" + vbCrLf + vbCrLf)
                         Print(1, "检查" + (RecID - 1).ToString + "条记录，没有发现编码错误的记录！" + vbCrLf)
                     Else
-                        ' W > 0 means at least one record was read, so RecID - 1 is never zero
+                        ' ErrRecCount > 0 means at least one record was read, so RecID - 1 is never zero
                         ' here. For example, 3 errors in 120 records gives 2.50%.
-                        Print(1, "检查" + (RecID - 1).ToString + "条记录，一共发现" + W.ToString + "条记录编码错误，占" + Format(100 * W / (RecID - 1), "#0.00") + "%。" + vbCrLf)
+                        Print(1, "检查" + (RecID - 1).ToString + "条记录，一共发现" + ErrRecCount.ToString + "条记录编码错误，占" + Format(100 * ErrRecCount / (RecID - 1), "#0.00") + "%。" + vbCrLf)
                     End If
 
                 Catch
@@ -167,7 +167,7 @@ Partial Public Class frmExamenew
                 ' As with points, an error here skips the rest of this table and notes the error
                 ' instead of its summary.
                 Try
-                    W = 0
+                    ErrRecCount = 0
                     objCmd = New OleDbCommand("Select * From [" + TabNameStr + "]", Conn)
                     objRd = objCmd.ExecuteReader
 
@@ -177,30 +177,30 @@ Partial Public Class frmExamenew
                         ToolStripStatusLabel2.Text = "正在检查【" + TabNameStr + "】排水管线编码问题，请稍候...<" + RecID.ToString + ">"
                         PDH = objRd("Lno")
 
-                        WStr = ""
+                        ExameCode = ""
                         If Mid(PDH, 1, 2) <> Mid(TabNameStr, 1, 2) Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "排水管线表名称和管线编码类型不符"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "排水管线表名称和管线编码类型不符"
                         End If
                         If (Val(Mid(PDH, 3, 4)) < 2000) Or (Val(Mid(PDH, 3, 4)) > 2050) Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "年份【" & Mid(PDH, 3, 4) & "】错误"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "年份【" & Mid(PDH, 3, 4) & "】错误"
                         End If
 
                         If Not StreetStr.Contains(Mid(PDH, 7, 5)) Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "街道代码【" & Mid(PDH, 7, 5) & "】不存在"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "街道代码【" & Mid(PDH, 7, 5) & "】不存在"
                         End If
 
                         If PDH.Length <> 23 Then
-                            WStr = IIf(WStr = "", "", WStr + ",") & "编码位数【" & PDH.Length.ToString & "】不正确，应为23位"
+                            ExameCode = IIf(ExameCode = "", "", ExameCode + ",") & "编码位数【" & PDH.Length.ToString & "】不正确，应为23位"
                         End If
 
-                        If WStr <> "" Then
-                            W = W + 1
-                            If W = 1 Then
+                        If ExameCode <> "" Then
+                            ErrRecCount = ErrRecCount + 1
+                            If ErrRecCount = 1 Then
                                 Print(1, "----------------------------------------------------------------------" + vbCrLf)
                                 Print(1, "【" + TabNameStr + "】排水管线编码问题如下：" + vbCrLf)
                             End If
-                            WStr = PDH + vbTab + WStr
-                            Print(1, Format(W, "") + vbTab + WStr + vbCrLf)
+                            ExameCode = PDH + vbTab + ExameCode
+                            Print(1, Format(ErrRecCount, "") + vbTab + ExameCode + vbCrLf)
                         End If
 
                         RecID = RecID + 1
@@ -208,12 +208,12 @@ Partial Public Class frmExamenew
                     End While
                     objRd.Close()
                     Print(1, vbCrLf)
-                    If W <= 0 Then
+                    If ErrRecCount <= 0 Then
                         Print(1, "----------------------------------------------------------------------" + vbCrLf)
                         Print(1, "【" + TabNameStr + "】排水管线编码问题如下：" + vbCrLf + vbCrLf)
                         Print(1, "检查" + (RecID - 1).ToString + "条记录，没有发现编码错误的记录！" + vbCrLf)
                     Else
-                        Print(1, "检查" + (RecID - 1).ToString + "条记录，一共发现" + W.ToString + "条记录编码错误，占" + Format(100 * W / (RecID - 1), "#0.00") + "%。" + vbCrLf)
+                        Print(1, "检查" + (RecID - 1).ToString + "条记录，一共发现" + ErrRecCount.ToString + "条记录编码错误，占" + Format(100 * ErrRecCount / (RecID - 1), "#0.00") + "%。" + vbCrLf)
                     End If
 
                 Catch

@@ -33,8 +33,8 @@ Partial Public Class frmExamenew
             End Try
         End Try
 
-        Dim K1 As Long
-        K1 = 0
+        Dim RecordNum As Long
+        RecordNum = 0
         Try
             ' MkDir throws when a folder already exists, so each fallback skips the levels already
             ' present and creates only the missing ones below.
@@ -60,7 +60,7 @@ Partial Public Class frmExamenew
         Print(1, "======================================================================" & vbCrLf & vbCrLf)
         '管道
         For K2 As Integer = 0 To 3
-            K1 = 0
+            RecordNum = 0
             ' A failing table skips only this type; its heading may still be written without a
             ' summary, and the run continues.
             Try
@@ -84,20 +84,20 @@ Partial Public Class frmExamenew
                     Windows.Forms.Application.DoEvents()
                     ToolStripStatusLabel2.Text = "正在检查排水管道倒坡记录，请稍候...【" & PipePSCode(K2) & "_PIPE】"
                     BDH = objRd.Item("Lno")
-                    K1 = K1 + 1
+                    RecordNum = RecordNum + 1
                     ' In minus Out is printed, so listed rows show a negative difference, such as
                     ' -0.3.
-                    Print(1, Format(K1, "") & "," & BDH & "  " & objRd.Item("In_Elev").ToString & "→" & objRd.Item("Out_Elev").ToString & "(" & (objRd.Item("In_Elev") - objRd.Item("Out_Elev")).ToString & ")" & vbCrLf)
+                    Print(1, Format(RecordNum, "") & "," & BDH & "  " & objRd.Item("In_Elev").ToString & "→" & objRd.Item("Out_Elev").ToString & "(" & (objRd.Item("In_Elev") - objRd.Item("Out_Elev")).ToString & ")" & vbCrLf)
                     RecID = RecID + 1
                 Loop
                 objRd.Close()
                 Print(1, vbCrLf)
-                If K1 <= 0 Then
+                If RecordNum <= 0 Then
                     Print(1, "检查" & PipePSName(K2) & "管道" & TOTALREC.ToString & "条记录，没有发现倒坡记录。" & vbCrLf)
                 Else
                     ' Listed rows are a subset of the counted ones, so TOTALREC is nonzero here:
                     ' 12 of 480 prints 2.50%.
-                    Print(1, "检查" & PipePSName(K2) & "管道" & TOTALREC.ToString & "条记录，一共发现" & K1.ToString & "条记录倒坡，占" & Format((K1 * 100 / TOTALREC), "#0.00") & "%。" & vbCrLf)
+                    Print(1, "检查" & PipePSName(K2) & "管道" & TOTALREC.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录倒坡，占" & Format((RecordNum * 100 / TOTALREC), "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
             End Try
@@ -105,7 +105,7 @@ Partial Public Class frmExamenew
         Next K2
         '管渠
         For K2 As Integer = 0 To 3
-            K1 = 0
+            RecordNum = 0
             Try
                 objCmd = New OleDb.OleDbCommand("Select Count(*) as RecNumMax  From " & PipePSCode(K2) & "_CONDUIT", Conn)
                 objRd = objCmd.ExecuteReader()
@@ -123,16 +123,16 @@ Partial Public Class frmExamenew
                     Windows.Forms.Application.DoEvents()
                     ToolStripStatusLabel2.Text = "正在检查排水管渠倒坡记录，请稍候...【" & PipePSCode(K2) & "_CONDUIT】"
                     BDH = objRd.Item("Lno")
-                    K1 = K1 + 1
-                    Print(1, Format(K1, "") & "," & BDH & "  " & objRd.Item("In_Elev").ToString & "→" & objRd.Item("Out_Elev").ToString & "(" & (objRd.Item("In_Elev") - objRd.Item("Out_Elev")).ToString & ")" & vbCrLf)
+                    RecordNum = RecordNum + 1
+                    Print(1, Format(RecordNum, "") & "," & BDH & "  " & objRd.Item("In_Elev").ToString & "→" & objRd.Item("Out_Elev").ToString & "(" & (objRd.Item("In_Elev") - objRd.Item("Out_Elev")).ToString & ")" & vbCrLf)
                     RecID = RecID + 1
                 Loop
                 objRd.Close()
                 Print(1, vbCrLf)
-                If K1 <= 0 Then
+                If RecordNum <= 0 Then
                     Print(1, "检查" & PipePSName(K2) & "管渠" & TOTALREC.ToString & "条记录，没有发现倒坡记录。" & vbCrLf)
                 Else
-                    Print(1, "检查" & PipePSName(K2) & "管渠" & TOTALREC.ToString & "条记录，一共发现" & K1.ToString & "条记录倒坡，占" & Format((K1 * 100 / TOTALREC), "#0.00") & "%。" & vbCrLf)
+                    Print(1, "检查" & PipePSName(K2) & "管渠" & TOTALREC.ToString & "条记录，一共发现" & RecordNum.ToString & "条记录倒坡，占" & Format((RecordNum * 100 / TOTALREC), "#0.00") & "%。" & vbCrLf)
                 End If
             Catch
             End Try

@@ -10,10 +10,10 @@ Partial Public Class frmExamenew
         '=================================================================================================
         Dim PipeFileNameStr, PipeFilePathStr As String
         PipeFileNameStr = "" : PipeFilePathStr = ""
-        Dim NNNN As String
-        Dim TmpNum As Long : TmpNum = 0
-        Dim BBNum As Long : BBNum = 0
-        Dim NNNNNB As String : NNNNNB = "" : NNNN = ""
+        Dim FeaTableNameStr As String
+        Dim OutNum As Long : OutNum = 0
+        Dim InNum As Long : InNum = 0
+        Dim PropTableNameStr As String : PropTableNameStr = "" : FeaTableNameStr = ""
         '=================================================================================================
         PipeFileNameStr = ReturnFileName(NewFileStr)
         PipeFilePathStr = ReturnFilePathStr(NewFileStr)
@@ -71,9 +71,9 @@ Partial Public Class frmExamenew
             ' The table name is split as two leading characters, one separator, then the type. For
             ' example, "AB_MANHOLE" gives prefix "AB" and type "MANHOLE". Names of any other type
             ' produce no report lines.
-            NNNN = Mid(TabNameStr, 4)
-            NNNNNB = Mid(TabNameStr, 1, 2)
-            Select Case NNNN
+            FeaTableNameStr = Mid(TabNameStr, 4)
+            PropTableNameStr = Mid(TabNameStr, 1, 2)
+            Select Case FeaTableNameStr
                 Case "MANHOLE", "POINT"
                     '==========================================================================================================
                     Try
@@ -87,55 +87,55 @@ Partial Public Class frmExamenew
                             ' table early and notes the error instead of its summary lines.
                             PDH = CType(objRd("Exp_No"), String)
                             '==========================================================================================================
-                            TmpNum = 0 : BBNum = 0
+                            OutNum = 0 : InNum = 0
                             Try
                                 ' Matches rows whose first 18 characters of Lno equal the point
-                                ' number, so TmpNum counts lines that flow out of it. The pipe and
+                                ' number, so OutNum counts lines that flow out of it. The pipe and
                                 ' conduit tables share the two-character prefix of the point
                                 ' table.
-                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax1  From " + NNNNNB + "_PIPE Where Mid(Lno,1,18)=?", Conn)
+                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax1  From " + PropTableNameStr + "_PIPE Where Mid(Lno,1,18)=?", Conn)
                                 objCmd1.Parameters.AddWithValue("@PDH", PDH)
                                 objRd1 = objCmd1.ExecuteReader
                                 ' Each reader is closed before the variable is reused for the next
                                 ' count query.
-                                If objRd1.Read = True Then TmpNum += objRd1("RecNumMax1")
+                                If objRd1.Read = True Then OutNum += objRd1("RecNumMax1")
                                 objRd1.Close()
                             Catch
                             End Try
                             ' A failing count query, such as a missing _CONDUIT table, is ignored
                             ' and adds nothing. The point can then be reported as having no links.
                             Try
-                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax2  From " + NNNNNB + "_CONDUIT Where Mid(Lno,1,18)=?", Conn)
+                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax2  From " + PropTableNameStr + "_CONDUIT Where Mid(Lno,1,18)=?", Conn)
                                 objCmd1.Parameters.AddWithValue("@PDH", PDH)
                                 objRd1 = objCmd1.ExecuteReader
-                                If objRd1.Read = True Then TmpNum += objRd1("RecNumMax2")
+                                If objRd1.Read = True Then OutNum += objRd1("RecNumMax2")
                                 objRd1.Close()
                             Catch
                             End Try
                             '==========================================================================================================
                             Try
                                 ' Matches rows whose Lno, with characters 14 to 18 removed, equals
-                                ' the point number, so BBNum counts lines that flow into it. For
+                                ' the point number, so InNum counts lines that flow into it. For
                                 ' example, an Lno of "ABCDEFGHIJKLM" + "00001" + "00002" gives
                                 ' "ABCDEFGHIJKLM00002" here and "ABCDEFGHIJKLM00001" in the
                                 ' outflow query.
-                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax3  From " + NNNNNB + "_PIPE Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
+                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax3  From " + PropTableNameStr + "_PIPE Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
                                 objCmd2.Parameters.AddWithValue("@PDH", PDH)
                                 objRd2 = objCmd2.ExecuteReader
-                                If objRd2.Read = True Then BBNum += objRd2("RecNumMax3")
+                                If objRd2.Read = True Then InNum += objRd2("RecNumMax3")
                                 objRd2.Close()
                             Catch
                             End Try
                             Try
-                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax4  From " + NNNNNB + "_CONDUIT Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
+                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax4  From " + PropTableNameStr + "_CONDUIT Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
                                 objCmd2.Parameters.AddWithValue("@PDH", PDH)
                                 objRd2 = objCmd2.ExecuteReader
-                                If objRd2.Read = True Then BBNum += objRd2("RecNumMax4")
+                                If objRd2.Read = True Then InNum += objRd2("RecNumMax4")
                                 objRd2.Close()
                             Catch
                             End Try
                             '==========================================================================================================
-                            If TmpNum = 0 And BBNum = 0 Then
+                            If OutNum = 0 And InNum = 0 Then
                                 WrongNum += 1
                                 ' The table header is written only before the first error, so a
                                 ' table with no errors gets only its summary line.
@@ -145,14 +145,14 @@ Partial Public Class frmExamenew
                                 End If
                                 ' Format with an empty pattern writes the running error number as
                                 ' a plain integer.
-                                Print(1, Format(WrongNum, "") + "," + vbTab + PDH + "  " & IIf(NNNN = "MANHOLE", "检查井", "管线点") & "没有连线记录" + vbCrLf)
-                            ElseIf TmpNum = 0 And BBNum > 1 Then
+                                Print(1, Format(WrongNum, "") + "," + vbTab + PDH + "  " & IIf(FeaTableNameStr = "MANHOLE", "检查井", "管线点") & "没有连线记录" + vbCrLf)
+                            ElseIf OutNum = 0 And InNum > 1 Then
                                 WrongNum += 1
                                 If WrongNum = 1 Then
                                     Print(1, "======================================================================" + vbCrLf)
                                     Print(1, "【" & TabNameStr & "】" + "管道流向不合理的记录如下：" + vbCrLf)
                                 End If
-                                Print(1, Format(WrongNum, "") + "," + vbTab + PDH + "  " & IIf(NNNN = "MANHOLE", "检查井", "管线点") & "流入" + BBNum.ToString + "次，没有流出" + vbCrLf)
+                                Print(1, Format(WrongNum, "") + "," + vbTab + PDH + "  " & IIf(FeaTableNameStr = "MANHOLE", "检查井", "管线点") & "流入" + InNum.ToString + "次，没有流出" + vbCrLf)
                             End If
                             RecID = RecID + 1
                         Loop : objRd.Close()
@@ -180,49 +180,49 @@ Partial Public Class frmExamenew
                             ToolStripStatusLabel2.Text = "正在检查<" + TabNameStr + ">排水管道流向不合理的记录，请稍候...【" + RecID.ToString + "】"
                             PDH = CType(objRd("Exp_No"), String)
                             '==========================================================================================================
-                            TmpNum = 0 : BBNum = 0
+                            OutNum = 0 : InNum = 0
                             Try
-                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax1  From " + NNNNNB + "_PIPE Where Mid(Lno,1,18)=?", Conn)
+                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax1  From " + PropTableNameStr + "_PIPE Where Mid(Lno,1,18)=?", Conn)
                                 objCmd1.Parameters.AddWithValue("@PDH", PDH)
                                 objRd1 = objCmd1.ExecuteReader
-                                If objRd1.Read = True Then TmpNum += objRd1("RecNumMax1")
+                                If objRd1.Read = True Then OutNum += objRd1("RecNumMax1")
                                 objRd1.Close()
                             Catch
                             End Try
                             Try
-                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax2  From " + NNNNNB + "_CONDUIT Where Mid(Lno,1,18)=?", Conn)
+                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax2  From " + PropTableNameStr + "_CONDUIT Where Mid(Lno,1,18)=?", Conn)
                                 objCmd1.Parameters.AddWithValue("@PDH", PDH)
                                 objRd1 = objCmd1.ExecuteReader
-                                If objRd1.Read = True Then TmpNum += objRd1("RecNumMax2")
+                                If objRd1.Read = True Then OutNum += objRd1("RecNumMax2")
                                 objRd1.Close()
                             Catch
                             End Try
                             '==========================================================================================================
                             Try
-                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax3  From " + NNNNNB + "_PIPE Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
+                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax3  From " + PropTableNameStr + "_PIPE Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
                                 objCmd2.Parameters.AddWithValue("@PDH", PDH)
                                 objRd2 = objCmd2.ExecuteReader
-                                If objRd2.Read = True Then BBNum += objRd2("RecNumMax3")
+                                If objRd2.Read = True Then InNum += objRd2("RecNumMax3")
                                 objRd2.Close()
                             Catch
                             End Try
                             Try
-                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax4  From " + NNNNNB + "_CONDUIT Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
+                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax4  From " + PropTableNameStr + "_CONDUIT Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
                                 objCmd2.Parameters.AddWithValue("@PDH", PDH)
                                 objRd2 = objCmd2.ExecuteReader
-                                If objRd2.Read = True Then BBNum += objRd2("RecNumMax4")
+                                If objRd2.Read = True Then InNum += objRd2("RecNumMax4")
                                 objRd2.Close()
                             Catch
                             End Try
                             '==========================================================================================================
-                            If TmpNum = 0 And BBNum = 0 Then
+                            If OutNum = 0 And InNum = 0 Then
                                 WrongNum += 1
                                 If WrongNum = 1 Then
                                     Print(1, "======================================================================" + vbCrLf)
                                     Print(1, "【" & TabNameStr & "】" + "管道流向不合理的记录如下：" + vbCrLf)
                                 End If
                                 Print(1, Format(WrongNum, "") + "," + vbTab + PDH + "  " + "雨水口没有连线记录" + vbCrLf)
-                            ElseIf TmpNum = 0 And BBNum > 0 Then
+                            ElseIf OutNum = 0 And InNum > 0 Then
                                 WrongNum += 1
                                 If WrongNum = 1 Then
                                     Print(1, "======================================================================" + vbCrLf)
@@ -252,49 +252,49 @@ Partial Public Class frmExamenew
                             ToolStripStatusLabel2.Text = "正在检查<" + TabNameStr + ">排水管道流向不合理的记录，请稍候...【" + RecID.ToString + "】"
                             PDH = CType(objRd("Exp_No"), String)
                             '==========================================================================================================
-                            TmpNum = 0 : BBNum = 0
+                            OutNum = 0 : InNum = 0
                             Try
-                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax1  From " + NNNNNB + "_PIPE Where Mid(Lno,1,18)=?", Conn)
+                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax1  From " + PropTableNameStr + "_PIPE Where Mid(Lno,1,18)=?", Conn)
                                 objCmd1.Parameters.AddWithValue("@PDH", PDH)
                                 objRd1 = objCmd1.ExecuteReader
-                                If objRd1.Read = True Then TmpNum += objRd1("RecNumMax1")
+                                If objRd1.Read = True Then OutNum += objRd1("RecNumMax1")
                                 objRd1.Close()
                             Catch
                             End Try
                             Try
-                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax2  From " + NNNNNB + "_CONDUIT Where Mid(Lno,1,18)=?", Conn)
+                                objCmd1 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax2  From " + PropTableNameStr + "_CONDUIT Where Mid(Lno,1,18)=?", Conn)
                                 objCmd1.Parameters.AddWithValue("@PDH", PDH)
                                 objRd1 = objCmd1.ExecuteReader
-                                If objRd1.Read = True Then TmpNum += objRd1("RecNumMax2")
+                                If objRd1.Read = True Then OutNum += objRd1("RecNumMax2")
                                 objRd1.Close()
                             Catch
                             End Try
                             '==========================================================================================================
                             Try
-                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax3  From " + NNNNNB + "_PIPE Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
+                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax3  From " + PropTableNameStr + "_PIPE Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
                                 objCmd2.Parameters.AddWithValue("@PDH", PDH)
                                 objRd2 = objCmd2.ExecuteReader
-                                If objRd2.Read = True Then BBNum += objRd2("RecNumMax3")
+                                If objRd2.Read = True Then InNum += objRd2("RecNumMax3")
                                 objRd2.Close()
                             Catch
                             End Try
                             Try
-                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax4  From " + NNNNNB + "_CONDUIT Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
+                                objCmd2 = New OleDb.OleDbCommand("Select Count(*) as RecNumMax4  From " + PropTableNameStr + "_CONDUIT Where Mid(Lno,1,13)+Mid(Lno,19)=?", Conn)
                                 objCmd2.Parameters.AddWithValue("@PDH", PDH)
                                 objRd2 = objCmd2.ExecuteReader
-                                If objRd2.Read = True Then BBNum += objRd2("RecNumMax4")
+                                If objRd2.Read = True Then InNum += objRd2("RecNumMax4")
                                 objRd2.Close()
                             Catch
                             End Try
                             '==========================================================================================================
-                            If TmpNum = 0 And BBNum = 0 Then
+                            If OutNum = 0 And InNum = 0 Then
                                 WrongNum += 1
                                 If WrongNum = 1 Then
                                     Print(1, "======================================================================" + vbCrLf)
                                     Print(1, "【" & TabNameStr & "】" + "管道流向不合理的记录如下：" + vbCrLf)
                                 End If
                                 Print(1, Format(WrongNum, "") + "," + vbTab + PDH + "  " + "排放口没有连线记录" + vbCrLf)
-                            ElseIf TmpNum > 0 And BBNum = 0 Then
+                            ElseIf OutNum > 0 And InNum = 0 Then
                                 WrongNum += 1
                                 If WrongNum = 1 Then
                                     Print(1, "======================================================================" + vbCrLf)

@@ -10,7 +10,6 @@ Partial Public Class frmExamenew
         Dim FilePathStr2 As String = ""
         Dim i As Integer
         Dim RecNumMax As Long = 0
-        Dim FieldNameStr As String = ""
 
         TabNameStr3 = Module1.ReturnFileName(NewFileStr)
         ' This path is joined directly with the folder names, so it must end with a path
@@ -39,7 +38,7 @@ Partial Public Class frmExamenew
             End Try
         End Try
 
-        Dim Co2 As Long = 0
+        Dim WrongNum As Long = 0
         ' MkDir throws when the folder already exists. Each Catch retries from one level deeper,
         ' so the levels that are missing get created whatever already exists. A failure at the
         ' dated level is ignored because that folder already exists.
@@ -75,9 +74,9 @@ Partial Public Class frmExamenew
             Select Case TabNameStr2
                 Case "MANHOLE"
                     Try
-                        ' Co2 is reset for each table. RecNumMax keeps the previous table's value
+                        ' WrongNum is reset for each table. RecNumMax keeps the previous table's value
                         ' only if the count query returns no row.
-                        Co2 = 0
+                        WrongNum = 0
                         ' The total row count is read before the scan because it is the divisor
                         ' for the error rate. For example, 3 faulty records out of 200 prints
                         ' 1.50%.
@@ -102,25 +101,25 @@ Partial Public Class frmExamenew
                             System.Windows.Forms.Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在提取【" & TabNameStr & "】排水管点对象编码错误的记录，请稍候...<" & RecID.ToString & ">"
                             PDH = objRd("Exp_No")
-                            Co2 += 1
+                            WrongNum += 1
                             ' The header is written only when the first faulty record is found.
-                            If Co2 = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<检查井>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
                             ' Format with an empty format string writes the running number with no
                             ' padding.
-                            Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<检查井>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -130,7 +129,7 @@ Partial Public Class frmExamenew
                     Print(1, vbCrLf & vbCrLf)
                 Case "COMB"
                     Try
-                        Co2 = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
@@ -146,22 +145,22 @@ Partial Public Class frmExamenew
                             System.Windows.Forms.Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在提取【" & TabNameStr & "】排水管点对象编码错误的记录，请稍候...<" & RecID.ToString & ">"
                             PDH = objRd("Exp_No")
-                            Co2 += 1
-                            If Co2 = 1 Then
+                            WrongNum += 1
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<雨水口>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<雨水口>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -169,7 +168,7 @@ Partial Public Class frmExamenew
                     Print(1, vbCrLf & vbCrLf)
                 Case "OUTFALL"
                     Try
-                        Co2 = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
@@ -185,22 +184,22 @@ Partial Public Class frmExamenew
                             System.Windows.Forms.Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在提取【" & TabNameStr & "】排水管点对象编码错误的记录，请稍候...<" & RecID.ToString & ">"
                             PDH = objRd("Exp_No")
-                            Co2 += 1
-                            If Co2 = 1 Then
+                            WrongNum += 1
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<排放口>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<排放口>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -208,7 +207,7 @@ Partial Public Class frmExamenew
                     Print(1, vbCrLf & vbCrLf)
                 Case "POINT"
                     Try
-                        Co2 = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
@@ -223,22 +222,22 @@ Partial Public Class frmExamenew
                             System.Windows.Forms.Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在提取【" & TabNameStr & "】排水管点对象编码错误的记录，请稍候...<" & RecID.ToString & ">"
                             PDH = objRd("Exp_No")
-                            Co2 += 1
-                            If Co2 = 1 Then
+                            WrongNum += 1
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<特征点>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<特征点>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -252,7 +251,7 @@ Partial Public Class frmExamenew
                 Case "GATE"
                 Case "VALVE"
                     Try
-                        Co2 = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
@@ -268,22 +267,22 @@ Partial Public Class frmExamenew
                             System.Windows.Forms.Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在提取【" & TabNameStr & "】排水管点对象编码错误的记录，请稍候...<" & RecID.ToString & ">"
                             PDH = objRd("Exp_No")
-                            Co2 += 1
-                            If Co2 = 1 Then
+                            WrongNum += 1
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<阀门>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<阀门>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -297,7 +296,7 @@ Partial Public Class frmExamenew
                 Case "FLOOD"
                 Case "DISCHARGER"
                     Try
-                        Co2 = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
@@ -314,22 +313,22 @@ Partial Public Class frmExamenew
                             System.Windows.Forms.Application.DoEvents()
                             ToolStripStatusLabel2.Text = "正在提取【" & TabNameStr & "】排水管点对象编码错误的记录，请稍候...<" & RecID.ToString & ">"
                             PDH = objRd("Exp_No")
-                            Co2 += 1
-                            If Co2 = 1 Then
+                            WrongNum += 1
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<排水户>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<排水户>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管点对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -339,7 +338,7 @@ Partial Public Class frmExamenew
                 ' their prefix.
                 Case "PIPE", "CONDUIT", "RIVER"
                     Try
-                        Co2 = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From " & TabNameStr, Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
@@ -366,29 +365,29 @@ Partial Public Class frmExamenew
                             ' Line records are identified by Lno, while point records are
                             ' identified by Exp_No.
                             PDH = objRd("Lno")
-                            Co2 += 1
-                            If Co2 = 1 Then
+                            WrongNum += 1
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】管线对象编码错误的记录如下：" & vbCrLf)
                             End If
                             Select Case Mid(TabNameStr, 1, 2)
                                 Case "HS", "PS"
-                                    Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040200】" & vbCrLf)
+                                    Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040200】" & vbCrLf)
                                 Case "YS"
-                                    Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040000】" & vbCrLf)
+                                    Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040000】" & vbCrLf)
                                 Case "WS"
-                                    Print(1, Format(Co2, "") & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040100】" & vbCrLf)
+                                    Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040100】" & vbCrLf)
                             End Select
                             RecID += 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If Co2 <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】管线对象编码错误的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "管线检查" & RecNumMax.ToString & "条记录，没有发现管线对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "管线检查" & RecNumMax.ToString & "条记录，一共发现" & Co2.ToString & "条记录管线对象编码错误，占" & Format((100 * Co2) / RecNumMax, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "管线检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管线对象编码错误，占" & Format((100 * WrongNum) / RecNumMax, "#0.00") & "%。" & vbCrLf)
                         End If
 
 
