@@ -5,8 +5,8 @@ Partial Public Class frmExamenew
 
     ''检查污水分区名称及编码
     Public Function ExamePipePSWSFQ(ByVal NewFileStr As String) As Boolean
-        Dim FileStr As String = "", PathStr As String = "", TabField0Str As String = ""
-        Dim RecordNum As Long = 0, FeatureNameStr As String = "", XZQHStr As String = ""
+        Dim FileStr As String = "", PathStr As String = ""
+        Dim RecordNum As Long = 0, XZQHStr As String = ""
         Dim SewageSystemIDBMStr As String = "", TabFlagStr As String = ""
         Dim TabLXStr As String = ""
         ''错误记录数

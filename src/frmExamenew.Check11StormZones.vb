@@ -6,16 +6,12 @@ Partial Public Class frmExamenew
     'g2.函数
     Public Function ExamePipePSYSFQ(ByVal NewFileStr As String) As Boolean
         Dim FilePath As String = ""
-        Dim AccessFileName As String = ""
         Dim FileNameStr As String = ""
         Dim RecNum As Long = 0
         Dim FileNameTrue As String = ""
         Dim FileNameFalse As String = ""
-        Dim FileNameAll As String = ""
-        Dim TabNameTrue As String = ""
         Dim TabName As String = ""
         Dim TabNameAll As String = ""
-        Dim ErrTypeStr As String = ""
         Dim RecNumWrong As Long = 0
 
         FileNameStr = ReturnFileName(NewFileStr)

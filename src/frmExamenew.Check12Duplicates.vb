@@ -11,37 +11,11 @@ Partial Public Class frmExamenew
     ''' </summary>
     Public Function ExamePipePSCFJL(ByVal NewFileStr As String) As Boolean
         Dim FileNameStr As String = ""
-        Dim FileNameShortStr As String = ""
         Dim PathStr As String = ""
-        Dim LNoFD As String = ""
-        Dim NoStr As String = ""
         Dim RecNumReal As Long = 0
-        Dim RowIDStr As String = ""
-        Dim FieldNameStr As String = ""
-        Dim AGElevStr As String = ""
-        Dim BGElevStr As String = ""
-        Dim HeightStr As String = ""
-        Dim RecNum As Long = 0
-        Dim AGElevDbl As String = ""
-        Dim BGElevDbl As String = ""
-        Dim PipeHeightDbl As String = ""
-        Dim AGElevFD As String
-        Dim BGElevFD As String
-        Dim StartDateStr As DateTime = Now()
-        Dim EndDateStr As DateTime = Now()
-        Dim DoneStr As String = ""
-        Dim NoteStr As String = ""
-        Dim SQLStr As String = ""
-        Dim GDNO, ItemFd, LNBCZDL, ZBFN, GMFD, LazyStr, ZBFNStr As String
-        Dim MDH As String
-        Dim ZDH As String
-        Dim NumA As Long = 0
-        Dim RecNumNEW As Long = 0
-        Dim NumB As Long = 0
-        Dim NumC As Long = 0
-        Dim NumD As Long = 0
+        Dim WrongNum As Long = 0
+        Dim CurRecordNum As Long = 0
         Dim LayerNameStr As String = ""
-        Dim ShowStr As String = ""
         FileNameStr = ReturnFileName(NewFileStr)
         PathStr = ReturnFilePathStr(NewFileStr)
         ' Full-width colons separate the time parts because an ASCII colon is not allowed in a
@@ -123,31 +97,31 @@ Partial Public Class frmExamenew
                     Try
                         ' Every row whose Exp_No occurs more than once is returned, ordered so the
                         ' copies sit together. A number present three times gives three report
-                        ' lines, and NumA counts rows, not distinct numbers.
+                        ' lines, and WrongNum counts rows, not distinct numbers.
                         objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Exp_No In (SELECT Exp_No FROM " & TabNameStr & " As Tmp GROUP BY Exp_No HAVING Count(*)>1 ) ORDER BY Exp_No", Conn)
                         objRd = objCmd.ExecuteReader
-                        NumA = 0
+                        WrongNum = 0
                         Do While objRd.Read
                             ' Lets the form repaint the status label and stay responsive during
                             ' long reads.
                             Application.DoEvents()
-                            NumA = NumA + 1
-                            ToolStripStatusLabel2.Text = "正在提取点表【" & TabNameStr & "】重点的记录，请稍候...<" & NumA.ToString & ">"
+                            WrongNum = WrongNum + 1
+                            ToolStripStatusLabel2.Text = "正在提取点表【" & TabNameStr & "】重点的记录，请稍候...<" & WrongNum.ToString & ">"
                             PDH = objRd.Item("Exp_No")
-                            If NumA = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】重复管点的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(NumA, "") & vbTab & PDH & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbCrLf)
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If NumA <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】重复管点的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumReal.ToString & "条记录，没有发现重复管点的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & NumA.ToString & "条重复管点，占" & Format((100 * NumA) / RecNumReal, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & WrongNum.ToString & "条重复管点，占" & Format((100 * WrongNum) / RecNumReal, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
@@ -163,26 +137,26 @@ Partial Public Class frmExamenew
                         ' every copy is listed.
                         objCmd = New OleDbCommand("Select * From " & TabNameStr & " Where Lno In (SELECT Lno FROM " & TabNameStr & " As Tmp GROUP BY Lno HAVING Count(*)>1 ) ORDER BY Lno", Conn)
                         objRd = objCmd.ExecuteReader
-                        NumA = 0
+                        WrongNum = 0
                         Do While objRd.Read
                             Application.DoEvents()
-                            NumA = NumA + 1
-                            ToolStripStatusLabel2.Text = "正在检查线表【" & TabNameStr & "】同向重复管段的记录，请稍候...<" & NumA.ToString & ">"
+                            WrongNum = WrongNum + 1
+                            ToolStripStatusLabel2.Text = "正在检查线表【" & TabNameStr & "】同向重复管段的记录，请稍候...<" & WrongNum.ToString & ">"
                             PDH = objRd.Item("Lno")
-                            If NumA = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】同向重复管段的记录如下：" & vbCrLf)
                             End If
-                            Print(1, Format(NumA, "") & vbTab & PDH & vbCrLf)
+                            Print(1, Format(WrongNum, "") & vbTab & PDH & vbCrLf)
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If NumA <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】同向重复管段的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumReal.ToString & "条记录，没有发现同向重复管段的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & NumA.ToString & "条同向重复管段，占" & Format((100 * NumA) / RecNumReal, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & WrongNum.ToString & "条同向重复管段，占" & Format((100 * WrongNum) / RecNumReal, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
@@ -192,11 +166,11 @@ Partial Public Class frmExamenew
                     Try
                         objCmd = New OleDbCommand("Select * From " & TabNameStr & " ORDER BY Lno", Conn)
                         objRd = objCmd.ExecuteReader
-                        NumA = 0
-                        NumB = 1
+                        WrongNum = 0
+                        CurRecordNum = 1
                         Do While objRd.Read
                             Application.DoEvents()
-                            ToolStripStatusLabel2.Text = "正在检查线表【" & TabNameStr & "】反向重复管段的记录，请稍候...<" & NumB.ToString & ">"
+                            ToolStripStatusLabel2.Text = "正在检查线表【" & TabNameStr & "】反向重复管段的记录，请稍候...<" & CurRecordNum.ToString & ">"
                             PDH = objRd.Item("Lno")
                             ' Lno is read as a 13-character shared prefix followed by two
                             ' 5-character parts, at positions 14-18 and 19-23. BDH is the prefix
@@ -221,26 +195,26 @@ Partial Public Class frmExamenew
                                 MyDataAdapter1.Fill(MyDataSet1)
                                 RecNum1 = MyDataSet1.Tables(0).Rows.Count
                                 If RecNum1 > 0 Then
-                                    NumA = NumA + 1
-                                    If NumA = 1 Then
+                                    WrongNum = WrongNum + 1
+                                    If WrongNum = 1 Then
                                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                         Print(1, "【" & TabNameStr & "】反向重复管段的记录如下：" & vbCrLf)
                                     End If
                                     ' The reversed Lno is rebuilt as prefix + second part + first
                                     ' part.
-                                    Print(1, Format(NumA, "") & vbTab & PDH & vbTab & "反向记录：" & SDH & Mid(BDH, 14, 5) & vbCrLf)
+                                    Print(1, Format(WrongNum, "") & vbTab & PDH & vbTab & "反向记录：" & SDH & Mid(BDH, 14, 5) & vbCrLf)
                                 End If
                             End If
-                            NumB = NumB + 1
+                            CurRecordNum = CurRecordNum + 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If NumA <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】反向重复管段的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumReal.ToString & "条记录，没有发现反向重复管段的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & NumA.ToString & "条反向重复管段，占" & Format((100 * NumA) / RecNumReal, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & WrongNum.ToString & "条反向重复管段，占" & Format((100 * WrongNum) / RecNumReal, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)
@@ -250,11 +224,11 @@ Partial Public Class frmExamenew
                     Try
                         objCmd = New OleDbCommand("Select * From " & TabNameStr & " ORDER BY Lno", Conn)
                         objRd = objCmd.ExecuteReader
-                        NumA = 0
-                        NumB = 1
+                        WrongNum = 0
+                        CurRecordNum = 1
                         Do While objRd.Read
                             Application.DoEvents()
-                            ToolStripStatusLabel2.Text = "正在检查线表【" & TabNameStr & "】孤立管段的记录，请稍候...<" & NumB.ToString & ">"
+                            ToolStripStatusLabel2.Text = "正在检查线表【" & TabNameStr & "】孤立管段的记录，请稍候...<" & CurRecordNum.ToString & ">"
                             PDH = objRd.Item("Lno")
                             BDH = Mid(PDH, 1, 18)
                             SDH = Mid(PDH, 1, 13) & Mid(PDH, 19, 5)
@@ -285,23 +259,23 @@ Partial Public Class frmExamenew
                             ' same-direction duplicate raises both counts to 2, so duplicated
                             ' segments are never listed here.
                             If RecNum1 = 1 And RecNum2 = 1 Then
-                                NumA = NumA + 1
-                                If NumA = 1 Then
+                                WrongNum = WrongNum + 1
+                                If WrongNum = 1 Then
                                     Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                     Print(1, "【" & TabNameStr & "】孤立管段的记录如下：" & vbCrLf)
                                 End If
-                                Print(1, Format(NumA, "") & vbTab & PDH & vbCrLf)
+                                Print(1, Format(WrongNum, "") & vbTab & PDH & vbCrLf)
                             End If
-                            NumB = NumB + 1
+                            CurRecordNum = CurRecordNum + 1
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If NumA <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】孤立管段的记录如下：" & vbCrLf & vbCrLf)
                             Print(1, "检查" & RecNumReal.ToString & "条记录，没有发现孤立管段的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & NumA.ToString & "条孤立管段，占" & Format((100 * NumA) / RecNumReal, "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumReal.ToString & "条记录，一共发现" & WrongNum.ToString & "条孤立管段，占" & Format((100 * WrongNum) / RecNumReal, "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" & vbCrLf)

@@ -4,7 +4,6 @@ Partial Public Class frmExamenew
 
     '检查排水字段填写是否不规范
     Public Function ExamePipePSFieldTxt(ByVal NewFileStr As String) As Boolean
-        Dim strWhere As String = ""
         Dim FileBaseName As String = ""
         Dim FilePathStr As String = ""
         Dim TabBaseName As String = ""
