@@ -4,7 +4,6 @@ Partial Public Class frmExame
     Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         TextBoxFile.Text = OpenFileDialog1.FileName
-        ReturnFileExtrName(TextBoxFile.Text)
         ButtonExame.Enabled = IIf(ListBoxSelect.Items.Count > 0 And Dir(TextBoxFile.Text) <> "" And (Check1.Checked Or Check2.Checked Or Check3.Checked Or Check4.Checked Or Check5.Checked Or Check6.Checked Or Check7.Checked Or Check8.Checked Or Check9.Checked Or Check10.Checked Or Check11.Checked Or Check12.Checked), True, False)
     End Sub
 

@@ -3,10 +3,6 @@ Imports System.Data.OleDb
 Partial Public Class frmExamenew
     Inherits System.Windows.Forms.Form
 
-#Region " Windows 窗体设计器生成的代码 "
-
-#End Region
-
 #Region "排水管道超长或超短(长度)错误检查"
     ''' <summary>
     ''' Opens the database, then writes two reports into the results folder beside it: overlong

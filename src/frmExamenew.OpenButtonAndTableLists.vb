@@ -7,7 +7,6 @@ Partial Public Class frmExamenew
     Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         TextBoxFile.Text = OpenFileDialog1.FileName
-        ReturnFileExtrName(TextBoxFile.Text)
         ' Checking is enabled only when tables are listed and Dir finds the chosen file; Dir
         ' returns "" when the file is absent.
         ButtonExame.Enabled = IIf((ListBoxSelect.Items.Count > 0) And (Dir(TextBoxFile.Text) <> ""), True, False)

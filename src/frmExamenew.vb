@@ -30,9 +30,9 @@ Partial Public Class frmExamenew
 
         ' The date parts are not zero-padded, so a single-digit month or day gives a single
         ' character.
-        DateStr = String.Concat(Now.Year.ToString, "-", Now.Month.ToString, "-", Now.Day.ToString).ToString
+        DateStr = Now.Year.ToString & "-" & Now.Month.ToString & "-" & Now.Day.ToString
         ' The time separators are full-width colons, not ASCII ones.
-        ExameTimeStr = String.Concat(DateStr, " ", Now.Hour.ToString, "：", Now.Minute.ToString, "：", Now.Second.ToString)
+        ExameTimeStr = DateStr & " " & Now.Hour.ToString & "：" & Now.Minute.ToString & "：" & Now.Second.ToString
 
         Call ExameDatabaseStructure(FileSelectStr)
 
@@ -58,7 +58,7 @@ Partial Public Class frmExamenew
 
     End Sub
 
-    Private Sub frmExame_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmExamenew_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = ExameTypeStr
 
         ' This guarantees a trailing backslash, so file names can be appended directly, e.g.
@@ -151,7 +151,6 @@ Partial Public Class frmExamenew
         ' state below is computed.
         Me.TextBoxFile.Text = Me.OpenFileDialog1.FileName
 
-        Call ReturnFileExtrName(Me.TextBoxFile.Text)
         Me.ButtonExame.Enabled = IIf(Me.ListBoxSelect.Items.Count > 0 And Dir(Me.TextBoxFile.Text) <> "", True, False)
     End Sub
 
