@@ -4,11 +4,11 @@ Partial Public Class frmExame
     Public Function ExamePipePSYSFQ(ByVal NewFileStr As String) As Boolean
         Dim FileNameStr As String = ""
         Dim FilePathStr As String = ""
-        Dim TabNameHead As String, TabNameTail As String, RecNumStr As Long = 0
+        Dim TabNameHead As String, TabNameTail As String, RecNumMax As Long = 0
         Dim i As Integer
         Dim StormNameTotalStr As String = ""
         Dim StormIDTotalStr As String = ""
-        Dim NumberStr As Long = 0
+        Dim WrongNum As Long = 0
         FileNameStr = ReturnFileName(NewFileStr)
         FilePathStr = ReturnFilePathStr(NewFileStr)
 
@@ -132,7 +132,7 @@ Partial Public Class frmExame
             Try
                 objCmd = New OleDb.OleDbCommand("Select Count(*) as RecNumMax  From " + TabNameStr, Conn)
                 objRd = objCmd.ExecuteReader
-                If objRd.Read Then RecNumStr = objRd.Item("RecNumMax")
+                If objRd.Read Then RecNumMax = objRd.Item("RecNumMax")
                 objRd.Close()
             Catch
             End Try
@@ -149,11 +149,11 @@ Partial Public Class frmExame
                         objCmd.Parameters.AddWithValue("@Names", "," + StormNameTotalStr)
                         objCmd.Parameters.AddWithValue("@Codes", "," + StormIDTotalStr)
                         objRd = objCmd.ExecuteReader
-                        NumberStr = 0
+                        WrongNum = 0
                         Do While objRd.Read
                             Application.DoEvents()
-                            NumberStr += 1
-                            ToolStripStatusLabel2.Text = "正在提取点【" + TabNameStr + "】雨水分区名称及编码错误的记录，请稍候...<" + NumberStr.ToString + ">"
+                            WrongNum += 1
+                            ToolStripStatusLabel2.Text = "正在提取点【" + TabNameStr + "】雨水分区名称及编码错误的记录，请稍候...<" + WrongNum.ToString + ">"
 
                             ' Point-type tables identify a record by Exp_No and line-type tables
                             ' by Lno.
@@ -166,23 +166,23 @@ Partial Public Class frmExame
 
                             ' The table heading is written only before the first faulty record, so
                             ' clean tables get their heading in the branch below.
-                            If NumberStr = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" + vbCrLf)
                                 Print(1, "【" + TabNameStr + "】雨水分区名称及编码错误的记录如下：" + vbCrLf)
                             End If
 
-                            Print(1, Format(NumberStr, "") + vbTab + PDH + vbTab + "雨水分区名称及编码错误:" + vbTab & objRd.Item("StormSystem_ID") & vbCrLf)
+                            Print(1, Format(WrongNum, "") + vbTab + PDH + vbTab + "雨水分区名称及编码错误:" + vbTab & objRd.Item("StormSystem_ID") & vbCrLf)
                         Loop
                         objRd.Close()
                         Print(1, vbCrLf)
-                        If NumberStr <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" + vbCrLf)
                             Print(1, "【" + TabNameStr + "】雨水分区名称及编码错误的记录如下：" + vbCrLf + vbCrLf)
-                            Print(1, "检查" + RecNumStr.ToString + "条记录，没有发现雨水分区名称及编码错误的记录！" + vbCrLf)
+                            Print(1, "检查" + RecNumMax.ToString + "条记录，没有发现雨水分区名称及编码错误的记录！" + vbCrLf)
                         Else
                             ' The share is the faulty count over the Count(*) result. For example,
                             ' 3 faulty records out of 200 prints "1.50%".
-                            Print(1, "检查" + RecNumStr.ToString + "条记录，一共发现" + NumberStr.ToString + "条记录雨水分区名称及编码错误，占" + Format(100 * NumberStr / RecNumStr, "#0.00") + "%。" + vbCrLf)
+                            Print(1, "检查" + RecNumMax.ToString + "条记录，一共发现" + WrongNum.ToString + "条记录雨水分区名称及编码错误，占" + Format(100 * WrongNum / RecNumMax, "#0.00") + "%。" + vbCrLf)
                         End If
                     Catch
                         Print(1, "----------------------------------------------------------------------" + vbCrLf)

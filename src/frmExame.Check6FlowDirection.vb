@@ -11,7 +11,7 @@ Partial Public Class frmExame
         FileNameStr = "" : PathStr = "" : Dim TempSQLStr As String
         Dim PropTableNameStr, FeaTableNameStr As String
         '同一编号记录数
-        Dim RecNum1, RecNum2 As Long : RecNum1 = 0 : RecNum2 = 0
+        Dim OutNum, InNum As Long : OutNum = 0 : InNum = 0
         FeaTableNameStr = "" : PropTableNameStr = ""
 
         '获取不带扩展名的文件名称
@@ -81,8 +81,8 @@ Partial Public Class frmExame
                 Case "MANHOLE", "POINT"
                     '检查井（P）、管线点（P）
                     Try
-                        ' Each point in the layer is counted against both line tables. RecNum1
-                        ' counts outgoing lines and RecNum2 counts incoming lines.
+                        ' Each point in the layer is counted against both line tables. OutNum
+                        ' counts outgoing lines and InNum counts incoming lines.
                         objCmd = New OleDbCommand("Select * From " & TabNameStr, Conn) '创建(使用)命令
                         objRd = objCmd.ExecuteReader() '运行SQL语句，完成填表
                         While objRd.Read()
@@ -91,7 +91,7 @@ Partial Public Class frmExame
                             ' CStr throws on a null Exp_No. The outer Catch then ends this layer's
                             ' scan with a note of the error instead of its summary line.
                             PDH = CStr(objRd.Item("Exp_No"))
-                            RecNum1 = 0 : RecNum2 = 0
+                            OutNum = 0 : InNum = 0
                             '检查管点是否有连线记录，没有的话记录下来
                             Try
                                 ' The first 18 characters of Lno are the start point's number, so
@@ -104,7 +104,7 @@ Partial Public Class frmExame
                                 objCmd1.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd1 = objCmd1.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd1.Read Then
-                                    RecNum1 += objRd1.Item("RecNumMax1")
+                                    OutNum += objRd1.Item("RecNumMax1")
                                 End If
                                 objRd1.Close()
                             Catch : End Try
@@ -115,7 +115,7 @@ Partial Public Class frmExame
                                 objCmd1.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd1 = objCmd1.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd1.Read Then
-                                    RecNum1 += objRd1.Item("RecNumMax2")
+                                    OutNum += objRd1.Item("RecNumMax2")
                                 End If
                                 objRd1.Close()
                             Catch : End Try
@@ -131,7 +131,7 @@ Partial Public Class frmExame
                                 objCmd2.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd2 = objCmd2.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd2.Read Then
-                                    RecNum2 += objRd2.Item("RecNumMax3")
+                                    InNum += objRd2.Item("RecNumMax3")
                                 End If
                                 objRd2.Close()
                             Catch : End Try
@@ -142,7 +142,7 @@ Partial Public Class frmExame
                                 objCmd2.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd2 = objCmd2.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd2.Read Then
-                                    RecNum2 += objRd2.Item("RecNumMax4")
+                                    InNum += objRd2.Item("RecNumMax4")
                                 End If
                                 objRd2.Close()
                             Catch : End Try
@@ -150,7 +150,7 @@ Partial Public Class frmExame
                             ' A manhole or pipe point is reported only when it has no lines at
                             ' all, or when it has no outflow and more than one inflow. A point
                             ' with exactly one inflow and no outflow passes.
-                            If RecNum1 = 0 And RecNum2 = 0 Then
+                            If OutNum = 0 And InNum = 0 Then
                                 ErrorNum += 1
                                 ' The layer header is printed only before the first error, so
                                 ' layers without errors get just the summary line.
@@ -160,13 +160,13 @@ Partial Public Class frmExame
                                 End If
                                 ' Format with an empty pattern writes the plain sequence number.
                                 Print(1, Format(ErrorNum, "") & "," & vbTab & PDH & "  " & IIf(FeaTableNameStr = "MANHOLE", "检查井", "管线点") & "没有连线记录" & vbCrLf)
-                            ElseIf RecNum1 = 0 And RecNum2 > 1 Then
+                            ElseIf OutNum = 0 And InNum > 1 Then
                                 ErrorNum += 1
                                 If ErrorNum = 1 Then
                                     Print(1, "======================================================================" & vbCrLf)
                                     Print(1, "【" & TabNameStr & "】管道流向不合理的记录如下：" & vbCrLf)
                                 End If
-                                Print(1, Format(ErrorNum, "") & "," & vbTab & PDH & "  " & IIf(FeaTableNameStr = "MANHOLE", "检查井", "管线点") & "流入" & RecNum2.ToString & "次，没有流出" & vbCrLf)
+                                Print(1, Format(ErrorNum, "") & "," & vbTab & PDH & "  " & IIf(FeaTableNameStr = "MANHOLE", "检查井", "管线点") & "流入" & InNum.ToString & "次，没有流出" & vbCrLf)
                             End If
 
                             RecID += 1
@@ -198,7 +198,7 @@ Partial Public Class frmExame
                             Application.DoEvents()
                             Me.ToolStripStatusLabel2.Text = "正在检查<" & TabNameStr & ">排水管道流向不合理的记录，请稍候...【" & RecID.ToString & "】"
                             PDH = CStr(objRd.Item("Exp_No"))
-                            RecNum1 = 0 : RecNum2 = 0
+                            OutNum = 0 : InNum = 0
                             '检查管点是否有连线记录，没有的话记录下来
                             Try
                                 TempSQLStr = "Select Count(*) as RecNumMax1  From " & PropTableNameStr & "_PIPE Where Mid(Lno,1,18)=?"
@@ -206,7 +206,7 @@ Partial Public Class frmExame
                                 objCmd1.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd1 = objCmd1.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd1.Read Then
-                                    RecNum1 += objRd1.Item("RecNumMax1")
+                                    OutNum += objRd1.Item("RecNumMax1")
                                 End If
                                 objRd1.Close()
                             Catch : End Try
@@ -217,7 +217,7 @@ Partial Public Class frmExame
                                 objCmd1.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd1 = objCmd1.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd1.Read Then
-                                    RecNum1 += objRd1.Item("RecNumMax2")
+                                    OutNum += objRd1.Item("RecNumMax2")
                                 End If
                                 objRd1.Close()
                             Catch : End Try
@@ -228,7 +228,7 @@ Partial Public Class frmExame
                                 objCmd2.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd2 = objCmd2.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd2.Read Then
-                                    RecNum2 += objRd2.Item("RecNumMax3")
+                                    InNum += objRd2.Item("RecNumMax3")
                                 End If
                                 objRd2.Close()
                             Catch : End Try
@@ -239,7 +239,7 @@ Partial Public Class frmExame
                                 objCmd2.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd2 = objCmd2.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd2.Read Then
-                                    RecNum2 += objRd2.Item("RecNumMax4")
+                                    InNum += objRd2.Item("RecNumMax4")
                                 End If
                                 objRd2.Close()
                             Catch : End Try
@@ -247,14 +247,14 @@ Partial Public Class frmExame
                             ' A storm inlet is reported when it has no lines, or when it has
                             ' inflow but no outflow. An inlet with outflow passes whether or not
                             ' it also has inflow.
-                            If RecNum1 = 0 And RecNum2 = 0 Then
+                            If OutNum = 0 And InNum = 0 Then
                                 ErrorNum += 1
                                 If ErrorNum = 1 Then
                                     Print(1, "======================================================================" & vbCrLf)
                                     Print(1, "【" & TabNameStr & "】管道流向不合理的记录如下：" & vbCrLf)
                                 End If
                                 Print(1, Format(ErrorNum, "") & "," & vbTab & PDH & "  " & "雨水口没有连线记录" & vbCrLf)
-                            ElseIf RecNum1 = 0 And RecNum2 > 0 Then
+                            ElseIf OutNum = 0 And InNum > 0 Then
                                 ErrorNum += 1
                                 If ErrorNum = 1 Then
                                     Print(1, "======================================================================" & vbCrLf)
@@ -285,7 +285,7 @@ Partial Public Class frmExame
                             Application.DoEvents()
                             Me.ToolStripStatusLabel2.Text = "正在检查<" & TabNameStr & ">排水管道流向不合理的记录，请稍候...【" & RecID.ToString & "】"
                             PDH = CStr(objRd.Item("Exp_No"))
-                            RecNum1 = 0 : RecNum2 = 0
+                            OutNum = 0 : InNum = 0
                             '检查管点是否有连线记录，没有的话记录下来
                             Try
                                 TempSQLStr = "Select Count(*) as RecNumMax1  From " & PropTableNameStr & "_PIPE Where Mid(Lno,1,18)=?"
@@ -293,7 +293,7 @@ Partial Public Class frmExame
                                 objCmd1.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd1 = objCmd1.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd1.Read Then
-                                    RecNum1 += objRd1.Item("RecNumMax1")
+                                    OutNum += objRd1.Item("RecNumMax1")
                                 End If
                                 objRd1.Close()
                             Catch : End Try
@@ -304,7 +304,7 @@ Partial Public Class frmExame
                                 objCmd1.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd1 = objCmd1.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd1.Read Then
-                                    RecNum1 += objRd1.Item("RecNumMax2")
+                                    OutNum += objRd1.Item("RecNumMax2")
                                 End If
                                 objRd1.Close()
                             Catch : End Try
@@ -315,7 +315,7 @@ Partial Public Class frmExame
                                 objCmd2.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd2 = objCmd2.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd2.Read Then
-                                    RecNum2 += objRd2.Item("RecNumMax3")
+                                    InNum += objRd2.Item("RecNumMax3")
                                 End If
                                 objRd2.Close()
                             Catch : End Try
@@ -326,21 +326,21 @@ Partial Public Class frmExame
                                 objCmd2.Parameters.AddWithValue("Exp_No", PDH)
                                 objRd2 = objCmd2.ExecuteReader() '运行SQL语句，完成填表
                                 If objRd2.Read Then
-                                    RecNum2 += objRd2.Item("RecNumMax4")
+                                    InNum += objRd2.Item("RecNumMax4")
                                 End If
                                 objRd2.Close()
                             Catch : End Try
 
                             ' An outfall is reported when it has no lines, or when it has outflow
                             ' but no inflow. An outfall with both inflow and outflow passes.
-                            If RecNum1 = 0 And RecNum2 = 0 Then
+                            If OutNum = 0 And InNum = 0 Then
                                 ErrorNum += 1
                                 If ErrorNum = 1 Then
                                     Print(1, "======================================================================" & vbCrLf)
                                     Print(1, "【" & TabNameStr & "】管道流向不合理的记录如下：" & vbCrLf)
                                 End If
                                 Print(1, Format(ErrorNum, "") & "," & vbTab & PDH & "  " & "排放口没有连线记录" & vbCrLf)
-                            ElseIf RecNum1 > 0 And RecNum2 = 0 Then
+                            ElseIf OutNum > 0 And InNum = 0 Then
                                 ErrorNum += 1
                                 If ErrorNum = 1 Then
                                     Print(1, "======================================================================" & vbCrLf)

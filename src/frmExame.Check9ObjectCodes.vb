@@ -16,8 +16,8 @@ Partial Public Class frmExame
 
         FileName = ReturnFileName(NewFileStr)
         DirName = ReturnFilePathStr(NewFileStr)
-        Dim BeforeCountNum As Long
-        Dim MHBeforeCountNum As Long
+        Dim WrongNum As Long
+        Dim RecNumMax As Long
 
         ' Full-width colons are used because ':' is not allowed in a Windows file name, and this
         ' time string becomes part of the report file name built below.
@@ -41,7 +41,7 @@ Partial Public Class frmExame
                 Exit Function
             End Try
         End Try
-        BeforeCountNum = 0
+        WrongNum = 0
         ' MkDir throws if the folder already exists. Each fallback therefore starts one level
         ' deeper, so the date folder is still created when its parent folders already exist. Every
         ' error is swallowed.
@@ -91,13 +91,13 @@ Partial Public Class frmExame
                     Try
                         ' The error counter is reset for each table because every table gets its
                         ' own count and rate.
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         ' The total counts every row, including rows with Null codes, and is used
                         ' only as the denominator of the error rate.
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         ' Code, wrapped in commas, is searched for inside this comma-wrapped list,
@@ -116,33 +116,33 @@ Partial Public Class frmExame
 
                             PDH = objRd("Exp_No")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
                             ' The section header is written only when the first bad row is found.
                             ' The branch below writes the same header when no bad rows exist, so
                             ' every checked table gets exactly one header.
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<检查井>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
 
-                            Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID = RecID + 1
                         End While
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<检查井>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
                             ' The rate is errors as a percent of all rows counted above. For
                             ' example, 3 bad rows out of 200 gives 1.50. This branch needs at
                             ' least one bad row, so the total is not zero unless the count query
                             ' failed.
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -151,11 +151,11 @@ Partial Public Class frmExame
                     Print(1, vbCrLf & vbCrLf)
                 Case "COMB"
                     Try
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040502,040522,040523,040604,',','+Code+',')=0", Conn)
@@ -167,26 +167,26 @@ Partial Public Class frmExame
 
                             PDH = objRd("Exp_No")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<雨水口>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
 
-                            Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID = RecID + 1
                         End While
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<雨水口>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -195,11 +195,11 @@ Partial Public Class frmExame
                     Print(1, vbCrLf & vbCrLf)
                 Case "OUTFALL"
                     Try
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040514,040603,040618,',','+Code+',')=0", Conn)
@@ -211,26 +211,26 @@ Partial Public Class frmExame
 
                             PDH = objRd("Exp_No")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<排放口>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
 
-                            Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID = RecID + 1
                         End While
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<排放口>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -239,11 +239,11 @@ Partial Public Class frmExame
                     Print(1, vbCrLf & vbCrLf)
                 Case "POINT"
                     Try
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         objCmd = New OleDbCommand("Select * From [" & TabNameStr & "] Where Instr(1,',040601,040602,040605,040606,040607,040608,040609,040610,040611,040612,040613,040614,040615,040616,040617,',','+Code+',')=0", Conn)
@@ -255,26 +255,26 @@ Partial Public Class frmExame
 
                             PDH = objRd("Exp_No")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<特征点>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
 
-                            Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID = RecID + 1
                         End While
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<特征点>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -286,11 +286,11 @@ Partial Public Class frmExame
                     '不检查
                 Case "VALVE"
                     Try
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         ' Valves allow exactly one code.
@@ -303,26 +303,26 @@ Partial Public Class frmExame
 
                             PDH = objRd("Exp_No")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<阀门>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
 
-                            Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID = RecID + 1
                         End While
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<阀门>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -334,11 +334,11 @@ Partial Public Class frmExame
                     '不检查
                 Case "DISCHARGER"
                     Try
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         ' A code can be allowed in more than one layer. 040525 is also allowed for
@@ -352,26 +352,26 @@ Partial Public Class frmExame
 
                             PDH = objRd("Exp_No")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】<排水户>管点对象编码错误的记录如下：" & vbCrLf)
                             End If
 
-                            Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
+                            Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管点对象编码【" & objRd("Code") & "】错误" & vbCrLf)
                             RecID = RecID + 1
                         End While
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】<排水户>管点对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，没有发现管点对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管点对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管点对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
@@ -380,11 +380,11 @@ Partial Public Class frmExame
                     Print(1, vbCrLf & vbCrLf)
                 Case "PIPE", "CONDUIT", "RIVER"
                     Try
-                        BeforeCountNum = 0
+                        WrongNum = 0
                         objCmd = New OleDbCommand("Select Count(*) as RecNumMax  From [" & TabNameStr & "]", Conn)
                         objRd = objCmd.ExecuteReader()
                         If objRd.Read Then
-                            MHBeforeCountNum = objRd("RecNumMax")
+                            RecNumMax = objRd("RecNumMax")
                         End If
                         objRd.Close()
                         ' The allowed pipe code depends on the two-letter network prefix of the
@@ -410,9 +410,9 @@ Partial Public Class frmExame
                             ' Pipes are identified by Lno, while point tables use Exp_No.
                             PDH = objRd("Lno")
 
-                            BeforeCountNum = BeforeCountNum + 1
+                            WrongNum = WrongNum + 1
 
-                            If BeforeCountNum = 1 Then
+                            If WrongNum = 1 Then
                                 Print(1, "----------------------------------------------------------------------" & vbCrLf)
                                 Print(1, "【" & TabNameStr & "】管线对象编码错误的记录如下：" & vbCrLf)
                             End If
@@ -421,11 +421,11 @@ Partial Public Class frmExame
                             ' chosen above for the same prefix.
                             Select Case Mid(TabNameStr, 1, 2)
                                 Case "HS", "PS"
-                                    Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040200】" & vbCrLf)
+                                    Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040200】" & vbCrLf)
                                 Case "YS"
-                                    Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040000】" & vbCrLf)
+                                    Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040000】" & vbCrLf)
                                 Case "WS"
-                                    Print(1, Format(BeforeCountNum) & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040100】" & vbCrLf)
+                                    Print(1, Format(WrongNum) & vbTab & PDH & vbTab & "管线对象编码【" & objRd("Code") & "】错误，正确应该是【040100】" & vbCrLf)
                             End Select
 
                             RecID = RecID + 1
@@ -433,13 +433,13 @@ Partial Public Class frmExame
                         objRd.Close()
                         Print(1, vbCrLf)
 
-                        If BeforeCountNum <= 0 Then
+                        If WrongNum <= 0 Then
                             Print(1, "----------------------------------------------------------------------" & vbCrLf)
                             Print(1, "【" & TabNameStr & "】管线对象编码错误的记录如下：" & vbCrLf & vbCrLf)
 
-                            Print(1, "管线检查" & MHBeforeCountNum.ToString & "条记录，没有发现管线对象编码错误的记录！" & vbCrLf)
+                            Print(1, "管线检查" & RecNumMax.ToString & "条记录，没有发现管线对象编码错误的记录！" & vbCrLf)
                         Else
-                            Print(1, "管线检查" & MHBeforeCountNum.ToString & "条记录，一共发现" & BeforeCountNum.ToString & "条记录管线对象编码错误，占" & Format((100 * BeforeCountNum) / (MHBeforeCountNum), "#0.00") & "%。" & vbCrLf)
+                            Print(1, "管线检查" & RecNumMax.ToString & "条记录，一共发现" & WrongNum.ToString & "条记录管线对象编码错误，占" & Format((100 * WrongNum) / (RecNumMax), "#0.00") & "%。" & vbCrLf)
                         End If
                     Catch
                         Call PrintExameError(TabNameStr, objRd)
